@@ -1,0 +1,6 @@
+''' <summary>
+''' Has no members, so an instance stores and loads nothing.
+''' </summary>
+Public Class Sucesos
+
+End Class
