@@ -2,29 +2,11 @@
 ''' Header of a goods-receipt document. Fields are copied to and from one row of the receipts table;
 ''' no query runs until a method is called.
 ''' </summary>
-Public Class EntradasMercancia
-    Private _Numero As String
-    Private _Fecha As Date
+Partial Public Class EntradasMercancia
     Private _Observacion As String
     Private _Estado As Integer
     Private _Usuario As String
 
-    Public Property Numero() As String
-        Get
-            Return _Numero
-        End Get
-        Set(ByVal value As String)
-            _Numero = value
-        End Set
-    End Property
-    Public Property Fecha() As Date
-        Get
-            Return _Fecha
-        End Get
-        Set(ByVal value As Date)
-            _Fecha = value
-        End Set
-    End Property
     Public Property Observacion() As String
         Get
             Return _Observacion

@@ -9,7 +9,7 @@ Imports MyGeneration.dOOdads
 ''' Goods-receipt header. Eliminar does not remove the receipt. It records stock history for each
 ''' detail line, adjusts stock balances and marks the header as voided.
 ''' </summary>
-Public Class EntradasMercancia
+Partial Public Class EntradasMercancia
 
     Private _Numero As String
     Public Property Numero() As String

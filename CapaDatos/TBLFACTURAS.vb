@@ -1,0 +1,483 @@
+''' <summary>
+''' The TBLFACTURAS table.
+''' </summary>
+Public Class TBLFACTURAS
+    Inherits SqlClientEntity
+
+    Public Sub New()
+        MyBase.New("TBLFACTURAS", Nothing, New String() {"NUMERO"})
+        ConnectionString = Conectar.Conexion
+    End Sub
+
+    Public ReadOnly Property Where As WhereColumns = Track(New WhereColumns())
+
+    Public Class WhereColumns
+        Inherits WhereClause
+
+        Public ReadOnly Property DOCUMENTO As WhereParameter = Add("DOCUMENTO")
+        Public ReadOnly Property NIT As WhereParameter = Add("NIT")
+    End Class
+
+    Public Function LoadByPrimaryKey(ByVal NUMERO As String) As Boolean
+        Return LoadByKeys(NUMERO)
+    End Function
+
+    Public Property ANTICIPO() As Decimal
+        Get
+            Return GetColumn("ANTICIPO")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("ANTICIPO", Value)
+        End Set
+    End Property
+
+    Public Property ANTICIPOIVA() As Decimal
+        Get
+            Return GetColumn("ANTICIPOIVA")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("ANTICIPOIVA", Value)
+        End Set
+    End Property
+
+    Public Property ANULADO() As Integer
+        Get
+            Return GetColumn("ANULADO")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("ANULADO", Value)
+        End Set
+    End Property
+
+    Public Property BODEGA() As String
+        Get
+            Return GetColumn("BODEGA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("BODEGA", Value)
+        End Set
+    End Property
+
+    Public Property CLAVEUSUARIO() As String
+        Get
+            Return GetColumn("CLAVEUSUARIO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("CLAVEUSUARIO", Value)
+        End Set
+    End Property
+
+    Public Property CODIGORETENCION() As String
+        Get
+            Return GetColumn("CODIGORETENCION")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("CODIGORETENCION", Value)
+        End Set
+    End Property
+
+    Public Property CPAGO() As Integer
+        Get
+            Return GetColumn("CPAGO")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("CPAGO", Value)
+        End Set
+    End Property
+
+    Public Property DESCUENTO() As Decimal
+        Get
+            Return GetColumn("DESCUENTO")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("DESCUENTO", Value)
+        End Set
+    End Property
+
+    Public Property DIRECCIONENTREGA() As String
+        Get
+            Return GetColumn("DIRECCIONENTREGA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("DIRECCIONENTREGA", Value)
+        End Set
+    End Property
+
+    Public Property DOCUMENTO() As String
+        Get
+            Return GetColumn("DOCUMENTO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("DOCUMENTO", Value)
+        End Set
+    End Property
+
+    Public Property ESPERA() As Integer
+        Get
+            Return GetColumn("ESPERA")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("ESPERA", Value)
+        End Set
+    End Property
+
+    Public Property FECHA() As Date
+        Get
+            Return GetColumn("FECHA")
+        End Get
+        Set(ByVal Value As Date)
+            SetColumn("FECHA", Value)
+        End Set
+    End Property
+
+    Public Property FECHACREACION() As Date
+        Get
+            Return GetColumn("FECHACREACION")
+        End Get
+        Set(ByVal Value As Date)
+            SetColumn("FECHACREACION", Value)
+        End Set
+    End Property
+
+    Public Property FLETE() As Decimal
+        Get
+            Return GetColumn("FLETE")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("FLETE", Value)
+        End Set
+    End Property
+
+    Public Property ICOTERM() As String
+        Get
+            Return GetColumn("ICOTERM")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("ICOTERM", Value)
+        End Set
+    End Property
+
+    Public Property IMPRESO() As Integer
+        Get
+            Return GetColumn("IMPRESO")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("IMPRESO", Value)
+        End Set
+    End Property
+
+    Public Property IVA() As Decimal
+        Get
+            Return GetColumn("IVA")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("IVA", Value)
+        End Set
+    End Property
+
+    Public Property MES() As String
+        Get
+            Return GetColumn("MES")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("MES", Value)
+        End Set
+    End Property
+
+    Public Property NIT() As String
+        Get
+            Return GetColumn("NIT")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("NIT", Value)
+        End Set
+    End Property
+
+    Public Property NUMERO() As String
+        Get
+            Return GetColumn("NUMERO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("NUMERO", Value)
+        End Set
+    End Property
+
+    Public Property NUM_DOC_ESPERA() As String
+        Get
+            Return GetColumn("NUM_DOC_ESPERA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("NUM_DOC_ESPERA", Value)
+        End Set
+    End Property
+
+    Public Property OBSERVACION() As String
+        Get
+            Return GetColumn("OBSERVACION")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("OBSERVACION", Value)
+        End Set
+    End Property
+
+    Public Property OBSERVACIONC() As String
+        Get
+            Return GetColumn("OBSERVACIONC")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("OBSERVACIONC", Value)
+        End Set
+    End Property
+
+    Public Property OBSERVACIOND() As String
+        Get
+            Return GetColumn("OBSERVACIOND")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("OBSERVACIOND", Value)
+        End Set
+    End Property
+
+    Public Property OBSERVACIONES() As String
+        Get
+            Return GetColumn("OBSERVACIONES")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("OBSERVACIONES", Value)
+        End Set
+    End Property
+
+    Public Property OBSERVACIONT() As String
+        Get
+            Return GetColumn("OBSERVACIONT")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("OBSERVACIONT", Value)
+        End Set
+    End Property
+
+    Public Property ORDENCOMPRA() As String
+        Get
+            Return GetColumn("ORDENCOMPRA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("ORDENCOMPRA", Value)
+        End Set
+    End Property
+
+    Public Property ORDENPRODUCCION() As String
+        Get
+            Return GetColumn("ORDENPRODUCCION")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("ORDENPRODUCCION", Value)
+        End Set
+    End Property
+
+    Public Property ORIGINARIA() As Integer
+        Get
+            Return GetColumn("ORIGINARIA")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("ORIGINARIA", Value)
+        End Set
+    End Property
+
+    Public Property PEDIDO() As String
+        Get
+            Return GetColumn("PEDIDO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("PEDIDO", Value)
+        End Set
+    End Property
+
+    Public Property PESOBRUTO() As Decimal
+        Get
+            Return GetColumn("PESOBRUTO")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("PESOBRUTO", Value)
+        End Set
+    End Property
+
+    Public Property PESONETO() As Decimal
+        Get
+            Return GetColumn("PESONETO")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("PESONETO", Value)
+        End Set
+    End Property
+
+    Public Property PLAZO() As Decimal
+        Get
+            Return GetColumn("PLAZO")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("PLAZO", Value)
+        End Set
+    End Property
+
+    Public Property PUERTOEMBARQUE() As String
+        Get
+            Return GetColumn("PUERTOEMBARQUE")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("PUERTOEMBARQUE", Value)
+        End Set
+    End Property
+
+    Public Property PUERTOLLEGADA() As String
+        Get
+            Return GetColumn("PUERTOLLEGADA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("PUERTOLLEGADA", Value)
+        End Set
+    End Property
+
+    Public Property REMISION() As String
+        Get
+            Return GetColumn("REMISION")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("REMISION", Value)
+        End Set
+    End Property
+
+    Public Property RETEFUENTE() As Decimal
+        Get
+            Return GetColumn("RETEFUENTE")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("RETEFUENTE", Value)
+        End Set
+    End Property
+
+    Public Property RETENCIONICA() As Decimal
+        Get
+            Return GetColumn("RETENCIONICA")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("RETENCIONICA", Value)
+        End Set
+    End Property
+
+    Public Property SERIALES() As Integer
+        Get
+            Return GetColumn("SERIALES")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("SERIALES", Value)
+        End Set
+    End Property
+
+    Public Property TASACAMBIO() As Decimal
+        Get
+            Return GetColumn("TASACAMBIO")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("TASACAMBIO", Value)
+        End Set
+    End Property
+
+    Public Property TERMINAL() As String
+        Get
+            Return GetColumn("TERMINAL")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("TERMINAL", Value)
+        End Set
+    End Property
+
+    Public Property TOTALBULTOS() As Decimal
+        Get
+            Return GetColumn("TOTALBULTOS")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("TOTALBULTOS", Value)
+        End Set
+    End Property
+
+    Public Property TRASLADO_GM() As Integer
+        Get
+            Return GetColumn("TRASLADO_GM")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("TRASLADO_GM", Value)
+        End Set
+    End Property
+
+    Public Property VALOR() As Decimal
+        Get
+            Return GetColumn("VALOR")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("VALOR", Value)
+        End Set
+    End Property
+
+    Public Property VENCIMIENTO() As Date
+        Get
+            Return GetColumn("VENCIMIENTO")
+        End Get
+        Set(ByVal Value As Date)
+            SetColumn("VENCIMIENTO", Value)
+        End Set
+    End Property
+
+    Public Property VENDEDOR() As String
+        Get
+            Return GetColumn("VENDEDOR")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("VENDEDOR", Value)
+        End Set
+    End Property
+
+    Public Property ZONA() As String
+        Get
+            Return GetColumn("ZONA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("ZONA", Value)
+        End Set
+    End Property
+
+    ''' <summary>The highest NUMERO in TBLFACTURAS, the number of the last invoice inserted; 0 when there is none.</summary>
+    Public Function UltimoFacturaInsertada() As Integer
+        Return CInt(If(LoadFromRawSql("SELECT MAX(CAST(NUMERO AS INT)) FROM [TBLFACTURAS]"), 0))
+    End Function
+
+    ''' <summary>
+    ''' The invoices whose NUMERO contains the text, in ascending NUMERO; when Consecutivo is given,
+    ''' only those whose DOCUMENTO equals it.
+    ''' </summary>
+    Public Function ListarFacturasPorNumero(ByVal Numero As String, ByVal Consecutivo As String) As DataTable
+        If String.IsNullOrEmpty(Consecutivo) Then
+            LoadFromRawSql("SELECT * FROM [TBLFACTURAS] WHERE NUMERO LIKE {0} ORDER BY NUMERO", "%" & Numero & "%")
+        Else
+            LoadFromRawSql("SELECT * FROM [TBLFACTURAS] WHERE NUMERO LIKE {0} AND DOCUMENTO = {1} ORDER BY NUMERO", "%" & Numero & "%", Consecutivo)
+        End If
+        Return DefaultView.ToTable()
+    End Function
+
+    ''' <summary>The rows that the caller's SQL returns, in a DataTable named NombreTabla.</summary>
+    Public Function CargarDataTableGenerico(ByVal Sql As String, ByVal NombreTabla As String) As DataTable
+        LoadFromRawSql(Sql)
+        Return DefaultView.ToTable(NombreTabla)
+    End Function
+
+    ''' <summary>The column names of the table NombreTabla, in order, one a row in COLUMN_NAME.</summary>
+    Public Function NombreColumnasGenerico(ByVal NombreTabla As String) As DataTable
+        LoadFromRawSql("SELECT * FROM [" & NombreTabla.Replace("]", "]]") & "] WHERE 1 = 0")
+        Dim Columnas As New DataTable(NombreTabla)
+        Columnas.Columns.Add("COLUMN_NAME", GetType(String))
+        For Each Columna As DataColumn In DefaultView.Table.Columns
+            Columnas.Rows.Add(Columna.ColumnName)
+        Next
+        Return Columnas
+    End Function
+
+End Class

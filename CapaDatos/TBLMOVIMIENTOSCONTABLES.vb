@@ -1,0 +1,114 @@
+''' <summary>
+''' The TBLMOVIMIENTOSCONTABLES table.
+''' </summary>
+Public Class TBLMOVIMIENTOSCONTABLES
+    Inherits SqlClientEntity
+
+    Public Sub New()
+        MyBase.New("TBLMOVIMIENTOSCONTABLES", "Id", New String() {"Id"})
+        ConnectionString = Conectar.Conexion
+    End Sub
+
+    Public ReadOnly Property Where As WhereColumns = Track(New WhereColumns())
+
+    Public Class WhereColumns
+        Inherits WhereClause
+
+        Public ReadOnly Property Numero As WhereParameter = Add("Numero")
+    End Class
+
+    Public Function LoadByPrimaryKey(ByVal Id As Integer) As Boolean
+        Return LoadByKeys(Id)
+    End Function
+
+    Public Property Anulado() As Integer
+        Get
+            Return GetColumn("Anulado")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("Anulado", Value)
+        End Set
+    End Property
+
+    Public Property Ccostos() As String
+        Get
+            Return GetColumn("Ccostos")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Ccostos", Value)
+        End Set
+    End Property
+
+    Public Property Credito() As Decimal
+        Get
+            Return GetColumn("Credito")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("Credito", Value)
+        End Set
+    End Property
+
+    Public Property Cuentacontable() As String
+        Get
+            Return GetColumn("Cuentacontable")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Cuentacontable", Value)
+        End Set
+    End Property
+
+    Public Property Debito() As Decimal
+        Get
+            Return GetColumn("Debito")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("Debito", Value)
+        End Set
+    End Property
+
+    Public Property Descripcion() As String
+        Get
+            Return GetColumn("Descripcion")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Descripcion", Value)
+        End Set
+    End Property
+
+    Public Property Id() As Integer
+        Get
+            Return GetColumn("Id")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("Id", Value)
+        End Set
+    End Property
+
+    Public Property NIT() As String
+        Get
+            Return GetColumn("NIT")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("NIT", Value)
+        End Set
+    End Property
+
+    Public Property Naturaleza() As Integer
+        Get
+            Return GetColumn("Naturaleza")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("Naturaleza", Value)
+        End Set
+    End Property
+
+    Public Property Numero() As String
+        Get
+            Return GetColumn("Numero")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Numero", Value)
+        End Set
+    End Property
+
+End Class

@@ -1,0 +1,237 @@
+''' <summary>
+''' The TBLORDENESPRODUCCION table.
+''' </summary>
+Public Class TBLORDENESPRODUCCION
+    Inherits SqlClientEntity
+
+    Public Sub New()
+        MyBase.New("TBLORDENESPRODUCCION", Nothing, New String() {"Numero"})
+        ConnectionString = Conectar.Conexion
+    End Sub
+
+    Public ReadOnly Property Where As WhereColumns = Track(New WhereColumns())
+
+    Public Class WhereColumns
+        Inherits WhereClause
+
+        Public ReadOnly Property Nit As WhereParameter = Add("Nit")
+    End Class
+
+    Public Function LoadByPrimaryKey(ByVal Numero As String) As Boolean
+        Return LoadByKeys(Numero)
+    End Function
+
+    Public Property Anulado() As Integer
+        Get
+            Return GetColumn("Anulado")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("Anulado", Value)
+        End Set
+    End Property
+
+    Public Property BODEGA() As String
+        Get
+            Return GetColumn("BODEGA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("BODEGA", Value)
+        End Set
+    End Property
+
+    Public Property CLAVEUSUARIO() As String
+        Get
+            Return GetColumn("CLAVEUSUARIO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("CLAVEUSUARIO", Value)
+        End Set
+    End Property
+
+    Public Property DEPARTAMENTO() As String
+        Get
+            Return GetColumn("DEPARTAMENTO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("DEPARTAMENTO", Value)
+        End Set
+    End Property
+
+    Public Property DOCUMENTO() As String
+        Get
+            Return GetColumn("DOCUMENTO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("DOCUMENTO", Value)
+        End Set
+    End Property
+
+    Public Property Descuento() As Decimal
+        Get
+            Return GetColumn("Descuento")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("Descuento", Value)
+        End Set
+    End Property
+
+    Public Property Despacho() As Date
+        Get
+            Return GetColumn("Despacho")
+        End Get
+        Set(ByVal Value As Date)
+            SetColumn("Despacho", Value)
+        End Set
+    End Property
+
+    Public Property Espera() As Integer
+        Get
+            Return GetColumn("Espera")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("Espera", Value)
+        End Set
+    End Property
+
+    Public Property FACTURADA() As Integer
+        Get
+            Return GetColumn("FACTURADA")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("FACTURADA", Value)
+        End Set
+    End Property
+
+    Public Property FECHACREACION() As Date
+        Get
+            Return GetColumn("FECHACREACION")
+        End Get
+        Set(ByVal Value As Date)
+            SetColumn("FECHACREACION", Value)
+        End Set
+    End Property
+
+    Public Property FORMAPAG() As String
+        Get
+            Return GetColumn("FORMAPAG")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("FORMAPAG", Value)
+        End Set
+    End Property
+
+    Public Property Fecha() As Date
+        Get
+            Return GetColumn("Fecha")
+        End Get
+        Set(ByVal Value As Date)
+            SetColumn("Fecha", Value)
+        End Set
+    End Property
+
+    Public Property Iva() As Decimal
+        Get
+            Return GetColumn("Iva")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("Iva", Value)
+        End Set
+    End Property
+
+    Public Property Mes() As String
+        Get
+            Return GetColumn("Mes")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Mes", Value)
+        End Set
+    End Property
+
+    Public Property Nit() As String
+        Get
+            Return GetColumn("Nit")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Nit", Value)
+        End Set
+    End Property
+
+    Public Property Numero() As String
+        Get
+            Return GetColumn("Numero")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Numero", Value)
+        End Set
+    End Property
+
+    Public Property OBSERVACIONES() As String
+        Get
+            Return GetColumn("OBSERVACIONES")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("OBSERVACIONES", Value)
+        End Set
+    End Property
+
+    Public Property SITIOENT() As String
+        Get
+            Return GetColumn("SITIOENT")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("SITIOENT", Value)
+        End Set
+    End Property
+
+    Public Property TASACAMBIO() As Decimal
+        Get
+            Return GetColumn("TASACAMBIO")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("TASACAMBIO", Value)
+        End Set
+    End Property
+
+    Public Property TERMINADA() As Integer
+        Get
+            Return GetColumn("TERMINADA")
+        End Get
+        Set(ByVal Value As Integer)
+            SetColumn("TERMINADA", Value)
+        End Set
+    End Property
+
+    Public Property Valor() As Decimal
+        Get
+            Return GetColumn("Valor")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("Valor", Value)
+        End Set
+    End Property
+
+    Public Property Vendedor() As String
+        Get
+            Return GetColumn("Vendedor")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Vendedor", Value)
+        End Set
+    End Property
+
+    Public Property ZONA() As String
+        Get
+            Return GetColumn("ZONA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("ZONA", Value)
+        End Set
+    End Property
+
+    ''' <summary>The production orders whose Numero contains the text, in ascending Numero.</summary>
+    Public Function ListarFacturasPorNumero(ByVal Numero As String) As DataTable
+        LoadFromRawSql("SELECT * FROM [TBLORDENESPRODUCCION] WHERE Numero LIKE {0} ORDER BY Numero", "%" & Numero & "%")
+        Return DefaultView.ToTable()
+    End Function
+
+End Class

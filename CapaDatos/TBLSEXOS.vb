@@ -1,0 +1,50 @@
+''' <summary>
+''' The TBLSEXOS table.
+''' </summary>
+Public Class TBLSEXOS
+    Inherits SqlClientEntity
+
+    Public Sub New()
+        MyBase.New("TBLSEXOS", Nothing, New String() {"CODIGO"})
+        ConnectionString = Conectar.Conexion
+    End Sub
+
+    Public ReadOnly Property Where As WhereColumns = Track(New WhereColumns())
+
+    Public Class WhereColumns
+        Inherits WhereClause
+
+        Public ReadOnly Property CODIGO As WhereParameter = Add("CODIGO")
+        Public ReadOnly Property NOMBRE As WhereParameter = Add("NOMBRE")
+    End Class
+
+    Public ReadOnly Property MetadataName As New ColumnNames()
+
+    Public Class ColumnNames
+        Public Const NOMBRE As String = "NOMBRE"
+        Public Const CODIGO As String = "CODIGO"
+    End Class
+
+    Public Function LoadByPrimaryKey(ByVal CODIGO As String) As Boolean
+        Return LoadByKeys(CODIGO)
+    End Function
+
+    Public Property CODIGO() As String
+        Get
+            Return GetColumn("CODIGO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("CODIGO", Value)
+        End Set
+    End Property
+
+    Public Property NOMBRE() As String
+        Get
+            Return GetColumn("NOMBRE")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("NOMBRE", Value)
+        End Set
+    End Property
+
+End Class

@@ -1,0 +1,70 @@
+''' <summary>
+''' The TBLSUBGRUPOS table.
+''' </summary>
+Public Class TBLSUBGRUPOS
+    Inherits SqlClientEntity
+
+    Public Sub New()
+        MyBase.New("TBLSUBGRUPOS", Nothing, New String() {"CODIGO"})
+        ConnectionString = Conectar.Conexion
+    End Sub
+
+    Public ReadOnly Property Where As WhereColumns = Track(New WhereColumns())
+
+    Public Class WhereColumns
+        Inherits WhereClause
+
+        Public ReadOnly Property CODIGO As WhereParameter = Add("CODIGO")
+        Public ReadOnly Property NOMBRE As WhereParameter = Add("NOMBRE")
+    End Class
+
+    Public Function LoadByPrimaryKey(ByVal CODIGO As String) As Boolean
+        Return LoadByKeys(CODIGO)
+    End Function
+
+    Public Property CCOSTOS() As String
+        Get
+            Return GetColumn("CCOSTOS")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("CCOSTOS", Value)
+        End Set
+    End Property
+
+    Public Property CODIGO() As String
+        Get
+            Return GetColumn("CODIGO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("CODIGO", Value)
+        End Set
+    End Property
+
+    Public Property DEPARTAMENTO() As String
+        Get
+            Return GetColumn("DEPARTAMENTO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("DEPARTAMENTO", Value)
+        End Set
+    End Property
+
+    Public Property GRUPO() As String
+        Get
+            Return GetColumn("GRUPO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("GRUPO", Value)
+        End Set
+    End Property
+
+    Public Property NOMBRE() As String
+        Get
+            Return GetColumn("NOMBRE")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("NOMBRE", Value)
+        End Set
+    End Property
+
+End Class

@@ -1,0 +1,70 @@
+''' <summary>
+''' The TBLTERMINALES table.
+''' </summary>
+Public Class TBLTERMINALES
+    Inherits SqlClientEntity
+
+    Public Sub New()
+        MyBase.New("TBLTERMINALES", Nothing, New String() {"CODIGO"})
+        ConnectionString = Conectar.Conexion
+    End Sub
+
+    Public ReadOnly Property Where As WhereColumns = Track(New WhereColumns())
+
+    Public Class WhereColumns
+        Inherits WhereClause
+
+        Public ReadOnly Property CODIGO As WhereParameter = Add("CODIGO")
+        Public ReadOnly Property NOMBRE As WhereParameter = Add("NOMBRE")
+    End Class
+
+    Public Function LoadByPrimaryKey(ByVal CODIGO As String) As Boolean
+        Return LoadByKeys(CODIGO)
+    End Function
+
+    Public Property BODEGA() As String
+        Get
+            Return GetColumn("BODEGA")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("BODEGA", Value)
+        End Set
+    End Property
+
+    Public Property CODIGO() As String
+        Get
+            Return GetColumn("CODIGO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("CODIGO", Value)
+        End Set
+    End Property
+
+    Public Property CONSECUTIVO() As String
+        Get
+            Return GetColumn("CONSECUTIVO")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("CONSECUTIVO", Value)
+        End Set
+    End Property
+
+    Public Property LOCALIDADDANE() As String
+        Get
+            Return GetColumn("LOCALIDADDANE")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("LOCALIDADDANE", Value)
+        End Set
+    End Property
+
+    Public Property NOMBRE() As String
+        Get
+            Return GetColumn("NOMBRE")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("NOMBRE", Value)
+        End Set
+    End Property
+
+End Class

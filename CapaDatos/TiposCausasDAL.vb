@@ -1,0 +1,43 @@
+''' <summary>
+''' The TiposCausas table.
+''' </summary>
+Public Class TiposCausasDAL
+    Inherits SqlClientEntity
+
+    Public Sub New()
+        MyBase.New("TiposCausas", Nothing, New String() {"Codigo"})
+        ConnectionString = Conectar.Conexion
+    End Sub
+
+    Public ReadOnly Property Where As WhereColumns = Track(New WhereColumns())
+
+    Public Class WhereColumns
+        Inherits WhereClause
+
+        Public ReadOnly Property Codigo As WhereParameter = Add("Codigo")
+        Public ReadOnly Property Nombre As WhereParameter = Add("Nombre")
+    End Class
+
+    Public Function LoadByPrimaryKey(ByVal Codigo As String) As Boolean
+        Return LoadByKeys(Codigo)
+    End Function
+
+    Public Property Codigo() As String
+        Get
+            Return GetColumn("Codigo")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Codigo", Value)
+        End Set
+    End Property
+
+    Public Property Nombre() As String
+        Get
+            Return GetColumn("Nombre")
+        End Get
+        Set(ByVal Value As String)
+            SetColumn("Nombre", Value)
+        End Set
+    End Property
+
+End Class

@@ -1,0 +1,54 @@
+#!/bin/bash
+# Starts, once, what the project's code talks to on this machine: MariaDB from the build's own data
+# folder (.build/mariadb) and the SQL Server stand-in (stubs/SqlServer) in front of it. A second run
+# leaves what already runs alone.
+set -e
+ROOT=$(cd "$(dirname "$0")/.." && pwd)
+DATA=$ROOT/.build/mariadb
+OUT=$ROOT/.build/sqlserver
+CONF=$ROOT/stubs/SqlServer/App.config
+setting() { sed -n "s/.*key=\"$1\" value=\"\([^\"]*\)\".*/\1/p" "$CONF"; }
+DBUSER=$(setting MariaDbUser); DBPASS=$(setting MariaDbPassword); DBPORT=$(setting MariaDbPort); TDSPORT=$(setting TcpPort)
+SQL="mariadb --no-defaults --socket=$DATA/mariadb.sock -uroot"
+
+# MariaDB
+mkdir -p "$DATA"
+cat > "$DATA/my.cnf" <<CNF
+[mariadbd]
+datadir=$DATA/data
+socket=$DATA/mariadb.sock
+pid-file=$DATA/mariadb.pid
+log-error=$DATA/error.log
+bind-address=127.0.0.1
+port=$DBPORT
+skip-name-resolve
+lower_case_table_names=1
+character-set-server=utf8mb4
+collation-server=utf8mb4_general_ci
+user=root
+CNF
+if [ ! -d "$DATA/data/mysql" ]; then
+  mariadb-install-db --defaults-file="$DATA/my.cnf" --auth-root-authentication-method=socket >"$DATA/install.log" 2>&1
+fi
+if ! $SQL -e 'SELECT 1' >/dev/null 2>&1; then
+  (setsid /usr/sbin/mariadbd --defaults-file="$DATA/my.cnf" </dev/null >/dev/null 2>&1 &)
+  for i in $(seq 120); do $SQL -e 'SELECT 1' >/dev/null 2>&1 && break; sleep 0.5; done
+  $SQL -e 'SELECT 1' >/dev/null || { tail -20 "$DATA/error.log"; exit 1; }
+fi
+$SQL -e "CREATE USER IF NOT EXISTS '$DBUSER'@'127.0.0.1' IDENTIFIED BY '$DBPASS';
+  ALTER USER '$DBUSER'@'127.0.0.1' IDENTIFIED BY '$DBPASS';
+  GRANT ALL PRIVILEGES ON *.* TO '$DBUSER'@'127.0.0.1' WITH GRANT OPTION;"
+
+# The SQL Server stand-in
+answers() { (exec 3<>"/dev/tcp/127.0.0.1/$TDSPORT") 2>/dev/null; }
+if ! answers; then
+  DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1 dotnet build "$ROOT/stubs/SqlServer/SqlServer.vbproj" -c Release -o "$OUT" -nologo -v q >"$ROOT/.build/sqlserver-build.log" 2>&1 \
+    || { cat "$ROOT/.build/sqlserver-build.log"; exit 1; }
+  nohup mono "$OUT/SqlServer.exe" </dev/null >>"$ROOT/.build/sqlserver.log" 2>&1 &
+  echo $! >"$ROOT/.build/sqlserver.pid"
+  for i in $(seq 60); do answers && break; sleep 0.5; done
+  answers || { cat "$ROOT/.build/sqlserver.log"; exit 1; }
+fi
+
+# Cierre names the server SOFTWARE\SQLEXPRESS: that host is this machine.
+grep -qiE '^[^#]*[[:space:]]SOFTWARE([[:space:]]|$)' /etc/hosts || echo '127.0.0.1 SOFTWARE' >>/etc/hosts

@@ -1,0 +1,14 @@
+#!/bin/bash
+# The README's test command: starts MariaDB and the stand-ins, builds everything and runs the
+# xunit tests under Mono, with a virtual display for the MsgBox calls some jobs end in.
+set -e
+ROOT=$(cd "$(dirname "$0")/.." && pwd)
+bash "$ROOT/stubs/start.sh"
+dotnet build "$ROOT/CapaNegocio.slnx" -nologo -v q
+export MONO_IOMAP=all
+set -o pipefail
+xvfb-run -a mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+  "$ROOT/tests/bin/Debug/net48/CapaNegocio.Tests.dll" -noshadow "$@" | tee "$ROOT/.build/tests.log"
+# The closing line in the plain form CI reads: N passed, N failed.
+sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$ROOT/.build/tests.log" |
+  awk '{print "xunit: " $1-$2-$3-$4 " passed, " $2+$3 " failed, " $4 " skipped"}'
