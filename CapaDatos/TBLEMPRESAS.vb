@@ -5,7 +5,7 @@ Public Class TBLEMPRESAS
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLEMPRESAS", Nothing, New String() {"Codigo"})
+        MyBase.New("TBLEMPRESAS", Nothing, New String() {"CODIGO_EMP"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -18,8 +18,8 @@ Public Class TBLEMPRESAS
         Public ReadOnly Property Nombre As WhereParameter = Add("Nombre")
     End Class
 
-    Public Function LoadByPrimaryKey(ByVal Codigo As String) As Boolean
-        Return LoadByKeys(Codigo)
+    Public Function LoadByPrimaryKey(ByVal CODIGO_EMP As String) As Boolean
+        Return LoadByKeys(CODIGO_EMP)
     End Function
 
     Public Property ActividadEconomica() As String
@@ -91,15 +91,6 @@ Public Class TBLEMPRESAS
         End Get
         Set(ByVal Value As String)
             SetColumn("Cod_departamento", Value)
-        End Set
-    End Property
-
-    Public Property Codigo() As String
-        Get
-            Return GetColumn("Codigo")
-        End Get
-        Set(ByVal Value As String)
-            SetColumn("Codigo", Value)
         End Set
     End Property
 

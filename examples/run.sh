@@ -4,5 +4,5 @@
 set -e
 ROOT=$(cd "$(dirname "$0")/.." && pwd)
 bash "$ROOT/stubs/start.sh"
-dotnet build "$ROOT/examples/Ejemplo.vbproj" -nologo -v q
+dotnet build "$ROOT/examples/Ejemplo.vbproj" -nologo -v q -clp:ErrorsOnly
 MONO_IOMAP=all mono "$ROOT/examples/bin/Debug/net48/Ejemplo.exe"

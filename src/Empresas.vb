@@ -386,11 +386,11 @@ Public Class Empresas
         End With
     End Sub
     ''' <summary>
-    ''' Returns True when a row with this primary key exists. Unlike the other methods, no
-    ''' connection string is set before the load.
+    ''' Returns True when a row with this primary key exists.
     ''' </summary>
     Public Function ValidarExistencia(ByVal Codigo As String) As Boolean
         Dim X As New TBLEMPRESAS
+        X.ConnectionString = ConnectionStrings("MiConnectionString2").ToString()
         X.LoadByPrimaryKey(Codigo)
         If X.RowCount > 0 Then
             Return True

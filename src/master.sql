@@ -4,10 +4,9 @@ CREATE TABLE TBLEMPRESAS (
     Actualizacioncostomercancia INT NULL,
     Actualizar_pos INT NULL,
     Autoretenedor INT NULL,
-    CODIGO_EMP VARCHAR(255) NULL,
+    CODIGO_EMP VARCHAR(50) NOT NULL,
     Carteraclientesfacturacion INT NULL,
     Cod_departamento VARCHAR(255) NULL,
-    Codigo VARCHAR(50) NOT NULL,
     Despachos INT NULL,
     Direccion VARCHAR(255) NULL,
     Dsn VARCHAR(255) NULL,
@@ -30,7 +29,7 @@ CREATE TABLE TBLEMPRESAS (
     Ubicacion DECIMAL(18,2) NULL,
     Wsordenescompras INT NULL,
     Wspedidosclientes INT NULL,
-    PRIMARY KEY (Codigo)
+    PRIMARY KEY (CODIGO_EMP)
 )
 GO
 

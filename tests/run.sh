@@ -4,7 +4,7 @@
 set -e
 ROOT=$(cd "$(dirname "$0")/.." && pwd)
 bash "$ROOT/stubs/start.sh"
-dotnet build "$ROOT/CapaNegocio.slnx" -nologo -v q
+dotnet build "$ROOT/CapaNegocio.slnx" -nologo -v q -clp:ErrorsOnly
 export MONO_IOMAP=all
 set -o pipefail
 xvfb-run -a mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \

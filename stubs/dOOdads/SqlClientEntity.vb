@@ -69,19 +69,17 @@ Public MustInherit Class SqlClientEntity
 
     ''' <summary>A column's value in the current row; Nothing for NULL or when there is no row.</summary>
     Protected Function GetColumn(ByVal Column As String) As Object
-        If Row Is Nothing OrElse Row.RowState = DataRowState.Deleted OrElse Row.IsNull(Column) Then Return Nothing
+        If Row Is Nothing OrElse Row.RowState = DataRowState.Deleted OrElse Not Table.Columns.Contains(Column) OrElse Row.IsNull(Column) Then Return Nothing
         Return Row(Column)
     End Function
 
+    ''' <summary>A column that no load brought, as on a row added to an empty entity, is added here.</summary>
     Protected Sub SetColumn(ByVal Column As String, ByVal Value As Object)
+        If Not Table.Columns.Contains(Column) Then Table.Columns.Add(Column, If(Value, "").GetType())
         Row(Column) = If(Value, DBNull.Value)
     End Sub
 
     Public Sub AddNew()
-        If Table.Columns.Count = 0 Then
-            Dim Command As New SqlCommand("SELECT * FROM [" & TableName & "] WHERE 1 = 0")
-            Load(Command)
-        End If
         Table.Rows.Add(Table.NewRow())
         Position = Table.Rows.Count - 1
     End Sub
@@ -155,6 +153,7 @@ Public MustInherit Class SqlClientEntity
                         Command.CommandText &= "; SELECT SCOPE_IDENTITY()"
                         Dim Id As Object = Nothing
                         Execute(Command, Sub() Id = Command.ExecuteScalar())
+                        If Not Table.Columns.Contains(IdentityColumn) Then Table.Columns.Add(IdentityColumn, GetType(Integer))
                         Table.Columns(IdentityColumn).ReadOnly = False
                         Item(IdentityColumn) = Id
                     End If
