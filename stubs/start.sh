@@ -50,5 +50,18 @@ if ! answers; then
   answers || { cat "$ROOT/.build/sqlserver.log"; exit 1; }
 fi
 
+# The zensatro web service stand-in
+ZOUT=$ROOT/.build/zensatro
+ZPORT=$(sed -n 's/.*key="Port" value="\([^"]*\)".*/\1/p' "$ROOT/stubs/zensatro/App.config")
+zanswers() { (exec 3<>"/dev/tcp/127.0.0.1/$ZPORT") 2>/dev/null; }
+if ! zanswers; then
+  dotnet build "$ROOT/stubs/zensatro/Zensatro.vbproj" -c Release -o "$ZOUT" -nologo -v q >"$ROOT/.build/zensatro-build.log" 2>&1 \
+    || { cat "$ROOT/.build/zensatro-build.log"; exit 1; }
+  nohup mono "$ZOUT/Zensatro.exe" </dev/null >>"$ROOT/.build/zensatro.log" 2>&1 &
+  echo $! >"$ROOT/.build/zensatro.pid"
+  for i in $(seq 60); do zanswers && break; sleep 0.5; done
+  zanswers || { cat "$ROOT/.build/zensatro.log"; exit 1; }
+fi
+
 # Cierre names the server SOFTWARE\SQLEXPRESS: that host is this machine.
 grep -qiE '^[^#]*[[:space:]]SOFTWARE([[:space:]]|$)' /etc/hosts || echo '127.0.0.1 SOFTWARE' >>/etc/hosts
