@@ -39,6 +39,50 @@ $SQL -e "CREATE USER IF NOT EXISTS '$DBUSER'@'127.0.0.1' IDENTIFIED BY '$DBPASS'
   ALTER USER '$DBUSER'@'127.0.0.1' IDENTIFIED BY '$DBPASS';
   GRANT ALL PRIVILEGES ON *.* TO '$DBUSER'@'127.0.0.1' WITH GRANT OPTION;"
 
+# Windows authentication (Integrated Security=True): a Kerberos realm of this machine's own, its KDC
+# on 127.0.0.1 only, holding the stand-in's service principals (in its keytab) and a ticket for the
+# running user. The test and start commands export KRB5_CONFIG and KRB5CCNAME for the client side.
+KRB=$ROOT/.build/krb5 REALM=CAPANEGOCIO.LOCAL
+export KRB5_CONFIG=$KRB/krb5.conf KRB5_KDC_PROFILE=$KRB/kdc.conf KRB5CCNAME=FILE:$KRB/ccache KRB5_KTNAME=FILE:$KRB/sqlserver.keytab
+mkdir -p "$KRB"
+cat > "$KRB/krb5.conf" <<CNF
+[libdefaults]
+    default_realm = $REALM
+    dns_lookup_kdc = false
+    dns_lookup_realm = false
+    rdns = false
+[realms]
+    $REALM = {
+        kdc = 127.0.0.1
+    }
+[domain_realm]
+    localhost = $REALM
+CNF
+cat > "$KRB/kdc.conf" <<CNF
+[kdcdefaults]
+    kdc_listen = 127.0.0.1
+    kdc_tcp_listen = 127.0.0.1
+[realms]
+    $REALM = {
+        database_name = $KRB/principal
+        key_stash_file = $KRB/stash
+        acl_file = $KRB/kadm5.acl
+    }
+[logging]
+    kdc = FILE:$KRB/kdc.log
+CNF
+if [ ! -f "$KRB/principal" ]; then
+  kdb5_util create -s -r $REALM -P "$(head -c 24 /dev/urandom | base64)" >/dev/null
+  for spn in MSSQLSvc/localhost:$TDSPORT MSSQLSvc/localhost MSSQLSvc/127.0.0.1:$TDSPORT; do
+    kadmin.local -q "addprinc -randkey $spn" >/dev/null 2>&1
+    kadmin.local -q "ktadd -k $KRB/sqlserver.keytab $spn" >/dev/null
+  done
+  head -c 24 /dev/urandom | base64 > "$KRB/user.pw"
+  kadmin.local -q "addprinc -pw $(cat "$KRB/user.pw") $(id -un)" >/dev/null 2>&1
+fi
+pgrep -f "krb5kdc -P $KRB/kdc.pid" >/dev/null || krb5kdc -P "$KRB/kdc.pid"
+klist -s 2>/dev/null || kinit "$(id -un)" <"$KRB/user.pw" >/dev/null
+
 # The SQL Server stand-in
 answers() { (exec 3<>"/dev/tcp/127.0.0.1/$TDSPORT") 2>/dev/null; }
 if ! answers; then

@@ -4,6 +4,8 @@
 set -e
 ROOT=$(cd "$(dirname "$0")/.." && pwd)
 bash "$ROOT/stubs/start.sh"
+# The Kerberos realm stubs/start.sh keeps, for Integrated Security.
+export KRB5_CONFIG=$ROOT/.build/krb5/krb5.conf KRB5CCNAME=FILE:$ROOT/.build/krb5/ccache
 dotnet build "$ROOT/CapaNegocio.slnx" -nologo -v q -clp:ErrorsOnly
 export MONO_IOMAP=all
 # The runner goes beside the tests, with their config as its own, and runs them in its own

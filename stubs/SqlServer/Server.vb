@@ -67,7 +67,7 @@ Class Session
     Private ReadOnly Client As TcpClient, Wire As NetworkStream, Spid As Integer
     Private ReadOnly Buffer As New MemoryStream()
     Private ReadOnly W As New BinaryWriter(Buffer)
-    Private Db As MySqlConnection, LoginDatabase As String
+    Private Db As MySqlConnection, LoginDatabase As String, User As String, LoginMessage As Byte(), Windows As Kerberos
     Private InTransaction As Boolean, TransactionId As Long
 
     Public Sub New(ByVal Client As TcpClient, ByVal Spid As Integer)
@@ -84,6 +84,7 @@ Class Session
                 Select Case Type
                     Case &H12 : PreLogin()
                     Case &H10 : If Not Login(Message) Then Exit Do
+                    Case &H11 : If Not Authenticate(Message) Then Exit Do
                     Case 1 : Batch(Message)
                     Case 3 : Rpc(Message)
                     Case &HE : TransactionRequest(Message)
@@ -208,9 +209,42 @@ Class Session
 
     Private Function Login(ByVal M As Byte()) As Boolean
         Dim Field = Function(Offset As Integer) Encoding.Unicode.GetString(M, BitConverter.ToUInt16(M, Offset), 2 * BitConverter.ToUInt16(M, Offset + 2))
-        Dim User As String = Field(40)
+        User = Field(40)
         LoginDatabase = Field(68)
         If LoginDatabase = "" Then LoginDatabase = "master"
+        LoginMessage = M
+        If (M(25) And &H80) = 0 Then Return Open()
+        ' Integrated Security: the Kerberos token rides in the SSPI field; later ones in SSPI messages.
+        Windows = New Kerberos()
+        Dim Length As Integer = BitConverter.ToUInt16(M, 80)
+        If Length = &HFFFF Then Length = BitConverter.ToInt32(M, 90)
+        Return Authenticate(M.Skip(BitConverter.ToUInt16(M, 78)).Take(Length).ToArray())
+    End Function
+
+    Private Function Authenticate(ByVal Ticket As Byte()) As Boolean
+        Dim Complete As Boolean, Reply As Byte()
+        Try
+            Reply = Windows.Accept(Ticket, Complete)
+        Catch Ex As InvalidOperationException
+            Fail(18452, "Login failed. The login is from an untrusted domain and cannot be used with Integrated authentication. (" & Ex.Message & ")", 14)
+            Done(&HFD, 2, 0, 0)
+            Send()
+            Return False
+        End Try
+        ' Once the client is authenticated its ticket is enough: Mono's SqlClient feeds a last server
+        ' token to a new context, so none is sent then.
+        If Reply IsNot Nothing AndAlso Not Complete Then Token(&HED, Sub(B)
+                                                 B.Write(CUShort(Reply.Length))
+                                                 B.Write(Reply)
+                                             End Sub)
+        If Not Complete Then Return True
+        User = Windows.User
+        Windows.Dispose()
+        Return Open()
+    End Function
+
+    Private Function Open() As Boolean
+        Dim M As Byte() = LoginMessage
         Try
             Db = New MySqlConnection(New MySqlConnectionStringBuilder() With {
                 .Server = Setting("MariaDbServer"), .Port = CUInt(Setting("MariaDbPort")),
