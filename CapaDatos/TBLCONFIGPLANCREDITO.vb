@@ -5,7 +5,7 @@ Public Class TBLCONFIGPLANCREDITO
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLCONFIGPLANCREDITO", Nothing, New String() {"Numero"})
+        MyBase.New("TBLCONFIGPLANCREDITO", Nothing, New String() {"Codigo"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -18,8 +18,8 @@ Public Class TBLCONFIGPLANCREDITO
         Public ReadOnly Property Nombre As WhereParameter = Add("Nombre")
     End Class
 
-    Public Function LoadByPrimaryKey(ByVal Numero As String) As Boolean
-        Return LoadByKeys(Numero)
+    Public Function LoadByPrimaryKey(ByVal Codigo As String) As Boolean
+        Return LoadByKeys(Codigo)
     End Function
 
     Public Property Codigo() As String
@@ -82,15 +82,6 @@ Public Class TBLCONFIGPLANCREDITO
         End Get
         Set(ByVal Value As String)
             SetColumn("Nombre", Value)
-        End Set
-    End Property
-
-    Public Property Numero() As String
-        Get
-            Return GetColumn("Numero")
-        End Get
-        Set(ByVal Value As String)
-            SetColumn("Numero", Value)
         End Set
     End Property
 

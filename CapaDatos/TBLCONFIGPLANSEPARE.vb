@@ -5,7 +5,7 @@ Public Class TBLCONFIGPLANSEPARE
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLCONFIGPLANSEPARE", Nothing, New String() {"Numero"})
+        MyBase.New("TBLCONFIGPLANSEPARE", Nothing, New String() {"Id"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -23,8 +23,8 @@ Public Class TBLCONFIGPLANSEPARE
         Public Const Vendedor As String = "Vendedor"
     End Class
 
-    Public Function LoadByPrimaryKey(ByVal Numero As String) As Boolean
-        Return LoadByKeys(Numero)
+    Public Function LoadByPrimaryKey(ByVal Id As Integer) As Boolean
+        Return LoadByKeys(Id)
     End Function
 
     Public Property CuentaBanco() As String
@@ -51,15 +51,6 @@ Public Class TBLCONFIGPLANSEPARE
         End Get
         Set(ByVal Value As Integer)
             SetColumn("Id", Value)
-        End Set
-    End Property
-
-    Public Property Numero() As String
-        Get
-            Return GetColumn("Numero")
-        End Get
-        Set(ByVal Value As String)
-            SetColumn("Numero", Value)
         End Set
     End Property
 

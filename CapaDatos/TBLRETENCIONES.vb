@@ -5,7 +5,7 @@ Public Class TBLRETENCIONES
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLRETENCIONES", Nothing, New String() {"Codigo"})
+        MyBase.New("TBLRETENCIONES", Nothing, New String() {"Retencion"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -17,8 +17,8 @@ Public Class TBLRETENCIONES
         Public ReadOnly Property Retencion As WhereParameter = Add("Retencion")
     End Class
 
-    Public Function LoadByPrimaryKey(ByVal Codigo As String) As Boolean
-        Return LoadByKeys(Codigo)
+    Public Function LoadByPrimaryKey(ByVal Retencion As String) As Boolean
+        Return LoadByKeys(Retencion)
     End Function
 
     Public Property Anticipoiva() As Decimal
@@ -36,15 +36,6 @@ Public Class TBLRETENCIONES
         End Get
         Set(ByVal Value As Decimal)
             SetColumn("Base", Value)
-        End Set
-    End Property
-
-    Public Property Codigo() As String
-        Get
-            Return GetColumn("Codigo")
-        End Get
-        Set(ByVal Value As String)
-            SetColumn("Codigo", Value)
         End Set
     End Property
 
@@ -120,11 +111,11 @@ Public Class TBLRETENCIONES
         End Set
     End Property
 
-    Public Property Retencion() As Decimal
+    Public Property Retencion() As String
         Get
             Return GetColumn("Retencion")
         End Get
-        Set(ByVal Value As Decimal)
+        Set(ByVal Value As String)
             SetColumn("Retencion", Value)
         End Set
     End Property

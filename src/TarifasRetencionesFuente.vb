@@ -182,7 +182,6 @@ Public Class TarifasRetencionesFuente
             .Anticipoiva = _AnticipoIva
             .Cuenta_autoreteIVA_SIMPLIFI = _RetencionIva
             .Cuenta_autoreteFuente_Autorete = _CuentaAutoRetencionReteFuente
-            .Anticipoiva = _CuentaAnticipoIva
             .Save()
         End With
     End Sub
@@ -201,9 +200,8 @@ Public Class TarifasRetencionesFuente
             .Cuentaventas = _CuentaVentas
             .Detalleventas = _DetalleVentas
             .Anticipoiva = _AnticipoIva
-            .Retencion = _RetencionIva
+            .Cuenta_autoreteIVA_SIMPLIFI = _RetencionIva
             .Cuenta_autoreteFuente_Autorete = _CuentaAutoRetencionReteFuente
-            .Anticipoiva = _CuentaAnticipoIva
             .Save()
         End With
     End Sub
@@ -283,7 +281,7 @@ Public Class TarifasRetencionesFuente
             _CuentaVentas = .Cuentaventas
             _DetalleVentas = .Detalleventas
             _AnticipoIva = .Anticipoiva
-            _RetencionIva = .Retencion
+            _RetencionIva = .Cuenta_autoreteIVA_SIMPLIFI
 
             _CuentaAutoRetencionReteFuente = .Cuenta_autoreteFuente_Autorete
             _CuentaAutoReteIvaSimplificado = .Cuenta_autoreteIVA_SIMPLIFI

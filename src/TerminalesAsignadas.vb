@@ -59,7 +59,7 @@ Public Class TerminalesAsignadas
     Public Sub Modificar(ByVal Terminal As String, ByVal Usuario As String)
         Dim r As New TPVAsignadas
         With r
-            .LoadByPrimaryKey(Terminal, Usuario)
+            .LoadByPrimaryKey(Usuario, Terminal)
             .Usuario = Me._Usuario
             .Terminal = Me._Terminal
             .Save()
@@ -119,7 +119,7 @@ Public Class TerminalesAsignadas
     Public Sub Cargar(ByVal Terminal As String, ByVal Usuario As String)
         Dim r As New TPVAsignadas
         With r
-            .LoadByPrimaryKey(Terminal, Usuario)
+            .LoadByPrimaryKey(Usuario, Terminal)
             _Usuario = .Usuario
             _Terminal = .Terminal
         End With

@@ -584,26 +584,24 @@ CREATE TABLE TBLCOMPROBANTES (
 GO
 
 CREATE TABLE TBLCONFIGPLANCREDITO (
-    Codigo VARCHAR(255) NULL,
+    Codigo VARCHAR(50) NOT NULL,
     CuentaBanco VARCHAR(255) NULL,
     CuentaContable VARCHAR(255) NULL,
     Interes DECIMAL(18,2) NULL,
     InteresMora DECIMAL(18,2) NULL,
     Meses DECIMAL(18,2) NULL,
     Nombre VARCHAR(255) NULL,
-    Numero VARCHAR(50) NOT NULL,
     Vendedor VARCHAR(255) NULL,
-    PRIMARY KEY (Numero)
+    PRIMARY KEY (Codigo)
 )
 GO
 
 CREATE TABLE TBLCONFIGPLANSEPARE (
     CuentaBanco VARCHAR(255) NULL,
     CuentaContable VARCHAR(255) NULL,
-    Id INT NULL,
-    Numero VARCHAR(50) NOT NULL,
+    Id INT NOT NULL,
     Vendedor VARCHAR(255) NULL,
-    PRIMARY KEY (Numero)
+    PRIMARY KEY (Id)
 )
 GO
 
@@ -2431,7 +2429,6 @@ GO
 CREATE TABLE TBLRETENCIONES (
     Anticipoiva DECIMAL(18,2) NULL,
     Base DECIMAL(18,2) NULL,
-    Codigo VARCHAR(50) NOT NULL,
     Cuenta_autoreteFuente_Autorete VARCHAR(255) NULL,
     Cuenta_autoreteIVA_SIMPLIFI VARCHAR(255) NULL,
     Cuenta_compras_SIMPLIFI VARCHAR(255) NULL,
@@ -2440,8 +2437,8 @@ CREATE TABLE TBLRETENCIONES (
     Detallecompras VARCHAR(255) NULL,
     Detalleventas VARCHAR(255) NULL,
     Porcentaje DECIMAL(18,2) NULL,
-    Retencion DECIMAL(18,2) NULL,
-    PRIMARY KEY (Codigo)
+    Retencion VARCHAR(50) NOT NULL,
+    PRIMARY KEY (Retencion)
 )
 GO
 
