@@ -245,8 +245,8 @@ Public Class MovimientosProduccion
             .SALIDASESPECIALES = _SalidasEspeciales
             .VALORVENTAS = _ValorVentas
             .VALORCOMPRAS = _ValorCompras
-            .COSTOPONDERADOFINAL = _SalidasEspeciales
-            .PROVEEDORULTIMACOMPRA = _Compras
+            .COSTOPONDERADOFINAL = _CostoPonderadoFinal
+            .PROVEEDORULTIMACOMPRA = _ProveedorUltimaCompra
             .FECHAULTIMACOMPRA = _FechaUltimaCompra
             .VALORULTIMACOMPRA = _ValorUltimaCompra
             .RESERVASCLIENTE = _ReservasCliente
@@ -274,8 +274,8 @@ Public Class MovimientosProduccion
             .SALIDASESPECIALES = _SalidasEspeciales
             .VALORVENTAS = _ValorVentas
             .VALORCOMPRAS = _ValorCompras
-            .COSTOPONDERADOFINAL = _SalidasEspeciales
-            .PROVEEDORULTIMACOMPRA = _Compras
+            .COSTOPONDERADOFINAL = _CostoPonderadoFinal
+            .PROVEEDORULTIMACOMPRA = _ProveedorUltimaCompra
             .FECHAULTIMACOMPRA = _FechaUltimaCompra
             .VALORULTIMACOMPRA = _ValorUltimaCompra
             .RESERVASCLIENTE = _ReservasCliente
