@@ -15,10 +15,12 @@ Public Class CodigosOperacionesDAL
         Inherits WhereClause
 
         Public ReadOnly Property Codigo As WhereParameter = Add("Codigo")
+        Public ReadOnly Property Nombre As WhereParameter = Add("Nombre")
     End Class
 
     Public Class ColumnNames
         Public Const Codigo As String = "Codigo"
+        Public Const Nombre As String = "Nombre"
     End Class
 
     Public Function LoadByPrimaryKey(ByVal Codigo As String) As Boolean

@@ -104,7 +104,7 @@ Public Class CodigosOperacionesBO
     End Function
 
     Public Function ListarPorCodigo(ByVal Codigo As String) As DataTable
-        Dim TA As New CapaDatos.TiposArchivosDAL
+        Dim TA As New CapaDatos.CodigosOperacionesDAL
 
         With TA
             .Where.Codigo.Value = String.Format("%{0}%", Codigo)
@@ -116,7 +116,7 @@ Public Class CodigosOperacionesBO
     End Function
 
     Public Function ListarPorNombre(ByVal Nombre As String) As DataTable
-        Dim TA As New CapaDatos.TiposArchivosDAL
+        Dim TA As New CapaDatos.CodigosOperacionesDAL
 
         With TA
             .Where.Nombre.Value = String.Format("%{0}%", Nombre)

@@ -485,6 +485,7 @@ Public Class DetallesOrdenesProduccion
             _Valor = .Valor
             _Cantidad = .Cantidad
             _Descuento = .Descuento
+            _Aumento = .Aumento
             _TarifaIva = .Tarifaiva
             _Ensamblado = .ENSAMBLADO
             _Anulado = .Anulado
@@ -569,6 +570,7 @@ Public Class DetallesOrdenesProduccion
             ' reference, the later ones are ignored.
             .Query.AddOrderBy("id", WhereParameter.Dir.ASC)
             .Query.Load()
+            _Id = .Id
             _Numero = .Numero
             _Referencia = .Referencia
             _Descripcion = .Descripcion
@@ -589,6 +591,8 @@ Public Class DetallesOrdenesProduccion
             _Altura = .Altura
             _Peso = .Peso
             _PesoInterior = .Pesointerior
+            _Propietario = .Propietario
+            _Subtotal = .Subtotal
             _DExt = .Dext
             _DInt = .Dint
             _Orden = .Orden

@@ -29,6 +29,13 @@ Public Class MovimientosProduccionTests
         Assert.True(Cargado.ValidarExistencia("MP1", "2024-08", "C1", "MPTELA", "L1", 1))
         Assert.Equal(100D, Cargado.SaldoInicial)
         Assert.False(Cargado.ValidarExistencia("MP1", "2024-08", "C1", "MPTELA", "L1", 3))
+
+        ' Lote and Rollo are written from the fields, so Modificar can move a balance to another roll
+        Cargado.Rollo = 3
+        Cargado.Modificar("MP1", "2024-08", "C1", "MPTELA", "L1", 1)
+        Assert.False(Mov.ValidarExistencia("MP1", "2024-08", "C1", "MPTELA", "L1", 1))
+        Assert.True(Mov.ValidarExistencia("MP1", "2024-08", "C1", "MPTELA", "L1", 3))
+        Assert.Equal(100D, Mov.SaldoInicial)
     End Sub
 
     <Fact>

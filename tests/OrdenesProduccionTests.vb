@@ -8,7 +8,7 @@ Public Class OrdenesProduccionTests
 
     Private Shared Sub Linea(ByVal Numero As String, ByVal Referencia As String, ByVal Cantidad As Decimal, ByVal Orden As Integer)
         Call New DetallesOrdenesProduccion With {.Numero = Numero, .Referencia = Referencia, .Descripcion = "Pieza " & Referencia,
-            .Cantidad = Cantidad, .Valor = 100, .Subtotal = Cantidad * 100, .Orden = Orden}.InsertarDetalle()
+            .Cantidad = Cantidad, .Valor = 100, .Subtotal = Cantidad * 100, .Aumento = Orden, .Orden = Orden}.InsertarDetalle()
     End Sub
 
     <Fact>
@@ -51,17 +51,18 @@ Public Class OrdenesProduccionTests
 
         ' CargarDetalleLinea takes the first line (lowest id) of a repeated reference
         Detalle.CargarDetalleLinea("OPD-3", "R1")
-        Assert.Equal(3D, Detalle.Cantidad)
+        Assert.Equal(CInt(Lineas.Rows(0)("Id")), Detalle.Id)
+        Assert.Equal(300D, Detalle.Subtotal)
 
         Dim Id As Integer = CInt(Lineas.Rows(1)("Id"))
         Detalle.CargarDetalle(Id)
         Detalle.Cantidad = 8
-        Detalle.Subtotal = 800
         Detalle.Modificar(Id)
         Dim Cargado As New DetallesOrdenesProduccion
         Cargado.CargarDetalle(Id)
-        Assert.Equal(800D, Cargado.Subtotal)
-        Assert.Equal("R2", Cargado.Referencia)
+        Assert.Equal(8D, Cargado.Cantidad)
+        Assert.Equal(2D, Cargado.Aumento)
+        Assert.Equal(500D, Cargado.Subtotal)
 
         Detalle.AgregarDetalleEliminar(Id)
         Detalle.AgregarDetalleEliminar(CInt(Lineas.Rows(0)("Id")))
