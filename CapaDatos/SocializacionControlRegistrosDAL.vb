@@ -5,7 +5,7 @@ Public Class SocializacionControlRegistrosDAL
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("SocializacionControlRegistros", "Consecutivo", New String() {"Consecutivo"})
+        MyBase.New("SocializacionControlRegistros", Nothing, New String() {"Consecutivo"})
         ConnectionString = Conectar.Conexion
     End Sub
 

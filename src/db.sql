@@ -400,7 +400,7 @@ CREATE TABLE SocializacionControlRegistros (
     AproboSolicitud INT NULL,
     CambiosRealizar VARCHAR(255) NULL,
     Cargo VARCHAR(255) NULL,
-    Consecutivo INT IDENTITY(1,1) NOT NULL,
+    Consecutivo INT NOT NULL,
     Elaboro VARCHAR(255) NULL,
     Fecha DATETIME NULL,
     JustificacionRechazo VARCHAR(255) NULL,
