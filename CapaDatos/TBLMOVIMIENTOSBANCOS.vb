@@ -5,7 +5,7 @@ Public Class TBLMOVIMIENTOSBANCOS
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLMOVIMIENTOSBANCOS", Nothing, New String() {"Codigo"})
+        MyBase.New("TBLMOVIMIENTOSBANCOS", "Id", New String() {"Id"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -21,8 +21,8 @@ Public Class TBLMOVIMIENTOSBANCOS
         Public Const Id As String = "Id"
     End Class
 
-    Public Function LoadByPrimaryKey(ByVal Codigo As String) As Boolean
-        Return LoadByKeys(Codigo)
+    Public Function LoadByPrimaryKey(ByVal Id As Integer) As Boolean
+        Return LoadByKeys(Id)
     End Function
 
     Public Property Banco() As String
@@ -31,15 +31,6 @@ Public Class TBLMOVIMIENTOSBANCOS
         End Get
         Set(ByVal Value As String)
             SetColumn("Banco", Value)
-        End Set
-    End Property
-
-    Public Property Codigo() As String
-        Get
-            Return GetColumn("Codigo")
-        End Get
-        Set(ByVal Value As String)
-            SetColumn("Codigo", Value)
         End Set
     End Property
 

@@ -195,7 +195,7 @@ Public Class DetallesNotasDebitoCxC
             If Naturaleza = 2 Then
                 ' CInt throws if Factura is not numeric, and the line is then left undeleted.
                 CXC.CargarEncabezado(CInt(Factura), Mes)
-                CXC.Creditos = CXC.Debitos - Valor
+                CXC.Debitos = CXC.Debitos - Valor
                 CXC.ModificarEncabezado(Factura, Mes)
             End If
             ' A new entity is used for each line, so MarkAsDeleted affects only this one row.
