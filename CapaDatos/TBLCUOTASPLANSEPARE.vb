@@ -15,6 +15,7 @@ Public Class TBLCUOTASPLANSEPARE
         Inherits WhereClause
 
         Public ReadOnly Property Numero As WhereParameter = Add("Numero")
+        Public ReadOnly Property ReciboCaja As WhereParameter = Add("ReciboCaja")
     End Class
 
     Public Function LoadByPrimaryKey(ByVal Id As Integer) As Boolean

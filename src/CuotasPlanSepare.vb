@@ -197,8 +197,8 @@ Public Class CuotasPlanSepare
         Dim loTable As New CapaDatos.TBLCUOTASPLANSEPARE
         With loTable
 
-            .Where.Numero.Value = Numero
-            .Where.Numero.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
+            .Where.ReciboCaja.Value = ReciboCaja
+            .Where.ReciboCaja.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
 
             .Query.AddOrderBy("Id", MyGeneration.dOOdads.WhereParameter.Dir.ASC)
             .Query.Load()
@@ -214,8 +214,8 @@ Public Class CuotasPlanSepare
         Dim loTable As New CapaDatos.TBLCUOTASPLANSEPARE
         With loTable
 
-            .Where.Numero.Value = Numero
-            .Where.Numero.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
+            .Where.ReciboCaja.Value = ReciboCaja
+            .Where.ReciboCaja.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
 
             .Query.AddOrderBy("Id", MyGeneration.dOOdads.WhereParameter.Dir.ASC)
             .Query.Load()

@@ -295,24 +295,24 @@ Public Class DistribucionPagos
         Dim Distribuciones As New TBLDISTRIBUCIONESPAGO 'Definimos la CapaDatos
         With Distribuciones
             .LoadByPrimaryKey(Numero)
-            .Numero = _Numero
-            .Tipo = _Tipo
-            .Mes = _Mes
-            .Fechahora = _FechaHora
-            .Formapago = _FormaPago
-            .Cheque = _Cheque
-            .Entidad = _Entidad
-            .Fechacobro = _FechaCobro
-            .Origen = _Origen
-            .Valor = _Valor
-            .Devuelta = _Devuelta
-            .Anulado = _Anulado
-            .Consignacion = _Consignacion
-            .Saldo_inicial = _SaldoInicial
-            .Terminal = _Terminal
-            .Espera = _Espera
-            .ZONA = _Zona
-            .FECHACREACION = _FechaCreacion
+            _Numero = .Numero
+            _Tipo = .Tipo
+            _Mes = .Mes
+            _FechaHora = .Fechahora
+            _FormaPago = .Formapago
+            _Cheque = .Cheque
+            _Entidad = .Entidad
+            _FechaCobro = .Fechacobro
+            _Origen = .Origen
+            _Valor = .Valor
+            _Devuelta = .Devuelta
+            _Anulado = .Anulado
+            _Consignacion = .Consignacion
+            _SaldoInicial = .Saldo_inicial
+            _Terminal = .Terminal
+            _Espera = .Espera
+            _Zona = .ZONA
+            _FechaCreacion = .FECHACREACION
         End With
     End Sub
 

@@ -26,6 +26,7 @@ Public Class CuentasxCobrarTests
         Assert.Equal(#5/31/2024#, Cargada.Vencimiento)
 
         Assert.Equal(2, Cuenta.ListarPorNumero("7100").Rows.Count)
+        Assert.Equal(2, Cuenta.ListarTodos().Select("Nit = 'N71'").Length)
         Assert.Equal(250D, CDec(Cuenta.ListarPorNumeroMes("071002", "20245").Rows(0)("Valor")))
         Assert.Equal(0, Cuenta.ListarPorNumeroMes("71002", "20246").Rows.Count)
 
