@@ -332,7 +332,7 @@ Partial Public Class EntradasMercancia
 
         Dim Transaccion As New Transacciones
         Dim Encabezado As New CapaDatos.TblEntradasMercancia
-        Dim detalles As New CapaDatos.TBLDETALLESCOMPRAS
+        Dim detalles As New CapaDatos.TblDetallesEntradasMercancia
         Dim mov As New CapaDatos.TBLMOVIMIENTOS
         Dim CxC As New CuentasxCobrar
 
@@ -390,7 +390,7 @@ Partial Public Class EntradasMercancia
                 ' The balance is changed only when a row already exists for this key. No row is
                 ' created otherwise.
                 If .ValidarExistencia(Encabezado.Bodega, Encabezado.Mes, detalles.Ccostos, detalles.Referencia) = True Then
-                    .Compras = .Ventas - detalles.Cantidad
+                    .Compras = .Compras - detalles.Cantidad
                     .Modificar(Encabezado.Bodega, Encabezado.Mes, detalles.Ccostos, detalles.Referencia)
                 End If
 
