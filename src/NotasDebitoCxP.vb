@@ -176,7 +176,7 @@ Public Class NotasDebitoCxP
     ''' with no enclosing transaction. If an adjustment throws, the note stays voided and the
     ''' invoices already processed keep their new credits.
     ''' </summary>
-    Public Sub Eliminar(ByVal Referencia As String)
+    Public Sub Eliminar(ByVal Numero As String)
         Dim oCuentasxPagar As New CuentasxPagar
         Dim oNotasDebitoCxP As New CapaDatos.TBLNOTASDEBITOCXP
         Dim oDetalles As CapaDatos.TBLDETALLESNOTASDEBITOCXP

@@ -53,37 +53,37 @@ Public Class DevolucionComprasTests
     <Fact>
     Public Sub AnularUnaDevolucionDevuelveSusLineasAlKardexYLasRegistraEnElHistorial()
         ComprasTests.Kardex("BD8", "RD83", 30, 10)
-        Registrar("8203", "NIT89")
-        Linea("8203", "RD83", 5)
-        Linea("8203", "RD84", 2)
+        Registrar("8303", "NIT89")
+        Linea("8303", "RD83", 5)
+        Linea("8303", "RD84", 2)
 
-        Call New DevolucionCompras().Eliminar(8203)
+        Call New DevolucionCompras().Eliminar(8303)
 
         Assert.Equal(15D, ComprasTests.ComprasKardex("BD8", "RD83"))
         Assert.Equal(-1D, ComprasTests.ComprasKardex("BD8", "RD84"))
-        Dim Filas As DataTable = ComprasTests.Historial("8203")
+        Dim Filas As DataTable = ComprasTests.Historial("8303")
         Assert.Equal(2, Filas.Rows.Count)
         Assert.Equal(New Object() {40D, 5D, 45D}, New Object() {Filas.Rows(0)("SaldoInicial"), Filas.Rows(0)("Resta"), Filas.Rows(0)("SaldoFinal")})
         Assert.Equal(New Object() {0D, 2D, 2D}, New Object() {Filas.Rows(1)("SaldoInicial"), Filas.Rows(1)("Resta"), Filas.Rows(1)("SaldoFinal")})
         Dim Devolucion As New DevolucionCompras
-        Devolucion.CargarEncabezado("8203")
+        Devolucion.CargarEncabezado("8303")
         Assert.True(Devolucion.Anulado)
     End Sub
 
     <Fact>
     Public Sub BorrarLineasSumaSuCantidadALasComprasDelKardexYLasElimina()
         ComprasTests.Kardex("BD8", "RD85", 0, 20)
-        Registrar("8205", "NIT90")
-        Dim Primera As Integer = Linea("8205", "RD85", 6)
-        Linea("8205", "RD86", 1)
+        Registrar("8305", "NIT90")
+        Dim Primera As Integer = Linea("8305", "RD85", 6)
+        Linea("8305", "RD86", 1)
 
         Dim Detalle As New DetallesDevolucionCompras
         Detalle.AgregarDetalleEliminar(Primera)
         Detalle.Eliminar()
 
         Assert.Equal(26D, ComprasTests.ComprasKardex("BD8", "RD85"))
-        Assert.Equal("RD86", Detalle.CargarDetalles("8205").Rows(0)("Referencia"))
-        Assert.Equal(1, Detalle.CargarDetalles("8205").Rows.Count)
+        Assert.Equal("RD86", Detalle.CargarDetalles("8305").Rows(0)("Referencia"))
+        Assert.Equal(1, Detalle.CargarDetalles("8305").Rows.Count)
     End Sub
 
 End Class

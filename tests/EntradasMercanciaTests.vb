@@ -74,20 +74,20 @@ Public Class EntradasMercanciaTests
     <Fact>
     Public Sub AnularUnaEntradaDescuentaSusLineasDelKardexYLasRegistraEnElHistorial()
         ComprasTests.Kardex("BE8", "RE83", 10, 15)
-        Registrar("EM83", "NIT92")
-        Linea("EM83", "RE83", 3)
-        Linea("EM83", "RE84", 2)
+        Registrar("EM93", "NIT92")
+        Linea("EM93", "RE83", 3)
+        Linea("EM93", "RE84", 2)
 
-        Call New EntradasMercancia().Eliminar("EM83")
+        Call New EntradasMercancia().Eliminar("EM93")
 
         Assert.Equal(12D, ComprasTests.ComprasKardex("BE8", "RE83"))
         Assert.Equal(-1D, ComprasTests.ComprasKardex("BE8", "RE84"))
-        Dim Filas As DataTable = ComprasTests.Historial("EM83")
+        Dim Filas As DataTable = ComprasTests.Historial("EM93")
         Assert.Equal(2, Filas.Rows.Count)
         Assert.Equal(New Object() {"25", 25D, 3D, 22D}, New Object() {Filas.Rows(0)("Modulo"), Filas.Rows(0)("SaldoInicial"), Filas.Rows(0)("Resta"), Filas.Rows(0)("SaldoFinal")})
         Assert.Equal(New Object() {0D, 2D, -2D}, New Object() {Filas.Rows(1)("SaldoInicial"), Filas.Rows(1)("Resta"), Filas.Rows(1)("SaldoFinal")})
         Dim Entrada As New EntradasMercancia
-        Entrada.CargarEncabezado("EM83")
+        Entrada.CargarEncabezado("EM93")
         Assert.True(Entrada.Anulado)
     End Sub
 

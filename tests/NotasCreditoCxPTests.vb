@@ -24,29 +24,29 @@ Public Class NotasCreditoCxPTests
 
     <Fact>
     Public Sub RegistraModificaYBuscaNotasCreditoConSusLineas()
-        Registrar("NC81", "NIT96")
-        Registrar("NC82", "NIT96")
-        Dim Id As Integer = Linea("NC81", "CPX1", 40, 1)
-        Linea("NC81", "CPX2", 30, 1)
+        Registrar("NC71", "NIT96")
+        Registrar("NC72", "NIT96")
+        Dim Id As Integer = Linea("NC71", "CPX1", 40, 1)
+        Linea("NC71", "CPX2", 30, 1)
         Dim Nota As New NotasCreditoCxP
-        Assert.True(Nota.ValidarExistencia("NC82"))
-        Assert.False(Nota.ValidarExistencia("NC89"))
+        Assert.True(Nota.ValidarExistencia("NC72"))
+        Assert.False(Nota.ValidarExistencia("NC79"))
 
-        Nota.CargarEncabezado("NC81")
+        Nota.CargarEncabezado("NC71")
         Nota.Valor = 90
-        Nota.ModificarEncabezado("NC81")
+        Nota.ModificarEncabezado("NC71")
         Dim Cargada As New NotasCreditoCxP
-        Cargada.CargarEncabezado("NC81")
+        Cargada.CargarEncabezado("NC71")
         Assert.Equal(90D, Cargada.Valor)
         Assert.Equal("NIT96", Cargada.Nit)
 
-        Assert.Equal(2, Nota.ListarPorNumero("NC8").Rows.Count)
+        Assert.Equal(2, Nota.ListarPorNumero("NC7").Rows.Count)
         Assert.Equal(2, Nota.ListarTodos().Select("Nit = 'NIT96'").Length)
         Assert.Equal(2, Nota.CargarTablaGenerica("SELECT * FROM TBLNOTASCREDITOCXP WHERE Nit = 'NIT96'", "Notas").Rows.Count)
         Assert.Equal(1, Nota.NombreColumnasGenerico("TBLNOTASCREDITOCXP").Select("COLUMN_NAME = 'Cuentacontable'").Length)
 
         Dim Detalle As New DetallesNotasCreditoCxP
-        Assert.Equal(2, Detalle.CargarDetalles("NC81").Rows.Count)
+        Assert.Equal(2, Detalle.CargarDetalles("NC71").Rows.Count)
         Detalle.CargarDetalle(Id)
         Detalle.Valor = 60
         Detalle.Modificar(Id)

@@ -48,23 +48,23 @@ Public Class OrdenesComprasTests
 
     <Fact>
     Public Sub AnularConservaLaOrdenYBorrarLineasLasElimina()
-        Registrar("OC83", "NIT87")
-        Linea("OC83", "RO83", 5)
-        Linea("OC83", "RO84", 7)
-        Linea("OC83", "RO83", 2)
+        Registrar("OC93", "NIT87")
+        Linea("OC93", "RO83", 5)
+        Linea("OC93", "RO84", 7)
+        Linea("OC93", "RO83", 2)
         Dim Orden As New OrdenesCompras
-        Orden.Eliminar("OC83")
-        Orden.CargarEncabezado("OC83")
+        Orden.Eliminar("OC93")
+        Orden.CargarEncabezado("OC93")
         Assert.True(Orden.Anulado)
 
         Dim Detalle As New DetallesOrdenesCompras
-        Detalle.CargarDetalleLinea("OC83", "RO83")
+        Detalle.CargarDetalleLinea("OC93", "RO83")
         Assert.Equal(5D, Detalle.Cantidad)
         Detalle.AgregarDetalleEliminar(Detalle.Id)
         Detalle.Eliminar()
-        Detalle.CargarDetalleLinea("OC83", "RO83")
+        Detalle.CargarDetalleLinea("OC93", "RO83")
         Assert.Equal(2D, Detalle.Cantidad)
-        Assert.Equal(2, Detalle.CargarDetalles("OC83").Rows.Count)
+        Assert.Equal(2, Detalle.CargarDetalles("OC93").Rows.Count)
     End Sub
 
 End Class
