@@ -222,4 +222,32 @@ Friend Module Ventas
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Runs one of the fixed closes of November 2011 over four receivables of 201111: an invoice of the
+    ''' month and a carried balance with something left to pay go into 201112 as opening balances, the
+    ''' invoice at its value and the balance at its opening amount; the two paid ones stay behind.
+    ''' </summary>
+    Friend Sub ComprobarCierre(ByVal Cerrar As Action)
+        Dim Numeros() As String = {"96311", "96312", "96313", "96314"}
+        Dim Limpiar As Action = Sub() Ejecutar("DELETE FROM TBLCUENTASXCOBRAR WHERE Numero IN ('" & String.Join("','", Numeros) & "')")
+        Dim Cuenta = Sub(Numero As String, Valor As Decimal, SaldoInicioMes As Decimal, Creditos As Decimal)
+                         Call New CuentasxCobrar With {.Numero = Numero, .Mes = "201111", .Zona = "001", .Nit = "N6C", .Valor = Valor, .SaldoInicioMes = SaldoInicioMes,
+                             .SaldoInicial = If(Valor = 0, 1, 0), .Creditos = Creditos, .Fecha = #11/2/2011#, .Vencimiento = #12/2/2011#, .FechaCreacion = #11/2/2011#}.InsertarEncabezado()
+                     End Sub
+        Limpiar()
+        Try
+            Cuenta("96311", 1190, 0, 190)
+            Cuenta("96312", 500, 0, 500)
+            Cuenta("96313", 0, 800, 300)
+            Cuenta("96314", 0, 400, 400)
+            Using Dialogo As New Dialogos
+                Cerrar()
+                Assert.Equal(1, Dialogo.Cerrados)
+            End Using
+            Assert.Equal({"96311 201111 1190 0 0", "96311 201112 0 1190 1", "96312 201111 500 0 0", "96313 201111 0 800 1", "96313 201112 0 800 1", "96314 201111 0 400 1"}, Cartera(Numeros))
+        Finally
+            Limpiar()
+        End Try
+    End Sub
+
 End Module
