@@ -3,21 +3,13 @@ Public Class FacturasTTests
 
     Private Const Tabla As String = "TBLFACTURASTMP", TablaLineas As String = "TBLDETALLESFACTURASTMP"
 
-    ''' <summary>Fills every text property still empty with "", as the ...T calls need all their parameters.</summary>
-    Private Shared Function Completa(Of T)(ByVal Objeto As T) As T
-        For Each Propiedad As Reflection.PropertyInfo In GetType(T).GetProperties().Where(Function(P) P.PropertyType Is GetType(String) AndAlso P.CanWrite)
-            If Propiedad.GetValue(Objeto) Is Nothing Then Propiedad.SetValue(Objeto, "")
-        Next
-        Return Objeto
-    End Function
-
     Private Shared Function Nueva(ByVal Numero As String, ByVal Nit As String, Optional ByVal Mes As String = "203006") As FacturasT
-        Return Completa(New FacturasT With {.Numero = Numero, .Mes = Mes, .Fecha = #6/3/2030#, .Vencimiento = #7/3/2030#, .FechaCreacion = #6/3/2030#,
+        Return Ventas.Completa(New FacturasT With {.Numero = Numero, .Mes = Mes, .Fecha = #6/3/2030#, .Vencimiento = #7/3/2030#, .FechaCreacion = #6/3/2030#,
             .Nit = Nit, .Valor = 1000, .Iva = 190, .Mesa = "M1"})
     End Function
 
     Private Shared Function Linea(ByVal Numero As String, ByVal Referencia As String, ByVal Division As Integer) As DetallesFacturasT
-        Return Completa(New DetallesFacturasT With {.Numero = Numero, .Referencia = Referencia, .Division = Division, .Cantidad = Division, .Valor = 100})
+        Return Ventas.Completa(New DetallesFacturasT With {.Numero = Numero, .Referencia = Referencia, .Division = Division, .Cantidad = Division, .Valor = 100})
     End Function
 
     Private Shared Function Lineas(ByVal Tabla As DataTable) As IEnumerable(Of String)

@@ -155,6 +155,14 @@ End Class
 ''' </summary>
 Friend Module Ventas
 
+    ''' <summary>Fills every text property still empty with "", as the ...T calls need all their parameters.</summary>
+    Friend Function Completa(Of T)(ByVal Objeto As T) As T
+        For Each Propiedad As Reflection.PropertyInfo In GetType(T).GetProperties().Where(Function(P) P.PropertyType Is GetType(String) AndAlso P.CanWrite)
+            If Propiedad.GetValue(Objeto) Is Nothing Then Propiedad.SetValue(Objeto, "")
+        Next
+        Return Objeto
+    End Function
+
     Friend Sub Existencias(ByVal Referencia As String, ByVal Inicial As Decimal, ByVal Vendidas As Decimal)
         Call New Productos With {.Referencia = Referencia, .Nombre = "Articulo " & Referencia, .FechaNuevoPbv = #6/1/2030#}.Insertar()
         Call New Movimientos With {.Bodega = "B6", .Mes = "203006", .Ccostos = "CC", .Referencia = Referencia, .SaldoInicial = Inicial, .Ventas = Vendidas, .FechaUltimaCompra = #6/1/2030#}.Insertar()
