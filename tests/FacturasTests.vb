@@ -150,8 +150,9 @@ Public Class FacturasTests
 End Class
 
 ''' <summary>
-''' What the sales documents' tests share: a product with a stock row to start from in warehouse B6, month 203006,
-''' cost centre CC, and the rows the jobs write, read back through the classes' own loaders.
+''' What the sales documents' tests share: a product with a stock row to start from (warehouse B6,
+''' month 203006, cost centre CC), and the rows the jobs write, read back through the classes' own
+''' loaders.
 ''' </summary>
 Friend Module Ventas
 
