@@ -1,5 +1,5 @@
 <Collection("BaseDatos")>
-Public Class OrdenesComprasTests
+Public Class OrdenesComprasBOTests
 
     <Fact>
     Public Sub RegistraModificaYEliminaOrdenesConSusLineas()
