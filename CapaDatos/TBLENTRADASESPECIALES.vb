@@ -5,7 +5,7 @@ Public Class TBLENTRADASESPECIALES
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLENTRADASESPECIALES", Nothing, New String() {"NUMERO"})
+        MyBase.New("TBLENTRADASESPECIALES", "NUMERO", New String() {"NUMERO"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -120,11 +120,11 @@ Public Class TBLENTRADASESPECIALES
         End Set
     End Property
 
-    Public Property NUMERO() As String
+    Public Property NUMERO() As Integer
         Get
             Return GetColumn("NUMERO")
         End Get
-        Set(ByVal Value As String)
+        Set(ByVal Value As Integer)
             SetColumn("NUMERO", Value)
         End Set
     End Property

@@ -5,7 +5,7 @@ Public Class TBLSALIDASESPECIALES
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLSALIDASESPECIALES", Nothing, New String() {"NUMERO"})
+        MyBase.New("TBLSALIDASESPECIALES", "NUMERO", New String() {"NUMERO"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -135,11 +135,11 @@ Public Class TBLSALIDASESPECIALES
         End Set
     End Property
 
-    Public Property NUMERO() As String
+    Public Property NUMERO() As Integer
         Get
             Return GetColumn("NUMERO")
         End Get
-        Set(ByVal Value As String)
+        Set(ByVal Value As Integer)
             SetColumn("NUMERO", Value)
         End Set
     End Property

@@ -5,7 +5,7 @@ Public Class TblSalidasAjustes
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLSALIDASAJUSTES", Nothing, New String() {"NUMERO"})
+        MyBase.New("TBLSALIDASAJUSTES", "NUMERO", New String() {"NUMERO"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -124,11 +124,11 @@ Public Class TblSalidasAjustes
         End Set
     End Property
 
-    Public Property NUMERO() As String
+    Public Property NUMERO() As Integer
         Get
             Return GetColumn("NUMERO")
         End Get
-        Set(ByVal Value As String)
+        Set(ByVal Value As Integer)
             SetColumn("NUMERO", Value)
         End Set
     End Property
