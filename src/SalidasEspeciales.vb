@@ -265,7 +265,7 @@ Public Class DetallesEntradasAjustes
         For Each Id As String In _DetallesEliminados
             Dim oDetallesEntradasAjustes As New TblDetallesEntradasAjustes
             With oDetallesEntradasAjustes
-                Dim oEntradasAjustes As New EntradasEspeciales
+                Dim oEntradasAjustes As New EntradasAjustes
                 Dim oMovimientos As New Movimientos
                 ' This loads the line into this object's own fields. Numero, Ccostos, Referencia
                 ' and Cantidad below come from it, so it must run before the header load.
