@@ -404,6 +404,7 @@ Public Class Cierre
             Trans.Confirmar()
 
             ActualizarCostos(MesNuevo)
+            RaiseEvent Finalizado()
 
         Catch ex As Exception
             ' On any failure the message box is shown from the worker thread, the transaction is

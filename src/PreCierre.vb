@@ -364,6 +364,7 @@ Public Class PreCierre
             trans.Confirmar()
             ' Runs after Confirmar, outside the pre-close transaction.
             ActualizarCostos(Mesnew)
+            RaiseEvent Finalizado()
         Catch ex As Exception
             MsgBox(ex.ToString)
             ' Any exception rolls back the whole pre-close, so no partial carry-forward is

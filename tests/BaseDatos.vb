@@ -14,7 +14,11 @@ Public Class BaseDatos
     End Sub
 
     Private Shared Sub Crear(ByVal Nombre As String, ByVal Script As String)
-        Dim Cadena As New SqlConnectionStringBuilder(ConfigurationManager.ConnectionStrings(Nombre).ConnectionString)
+        Crear(New SqlConnectionStringBuilder(ConfigurationManager.ConnectionStrings(Nombre).ConnectionString), Script)
+    End Sub
+
+    ''' <summary>Creates the database that Cadena names anew from the script.</summary>
+    Public Shared Sub Crear(ByVal Cadena As SqlConnectionStringBuilder, ByVal Script As String)
         Dim BD As String = Cadena.InitialCatalog
         Cadena.InitialCatalog = "master"
         Ejecutar(Cadena.ConnectionString, "IF EXISTS (SELECT * FROM master..sysdatabases WHERE Name = @nombre)" & vbNewLine & "DROP DATABASE " & BD & vbNewLine & "CREATE DATABASE " & BD, BD)
