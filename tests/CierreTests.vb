@@ -8,9 +8,27 @@ Public Class BaseDatosGM62
     Public Sub New()
         BaseDatos.Crear(New SqlConnectionStringBuilder(Cadena), "db.sql")
     End Sub
+
+    Public Shared Sub Control(ByVal Año As String, ByVal Mes As String)
+        Dim Control As New ControlMes With {.Año = Año, .Mes = Mes}
+        If Control.ValidarExistencia(1) Then Control.Modificar(1) Else Control.Insertar()
+    End Sub
+
+    Public Shared Function MesDeControl() As String
+        Dim Control As New ControlMes
+        Control.CargarControl()
+        Return Control.Año & Control.Mes
+    End Function
+
+    ''' <summary>Waits for the worker thread that a handler of ProcesoIniciado caught.</summary>
+    Public Shared Sub Esperar(ByVal Hilo As Func(Of Threading.Thread))
+        Assert.True(Threading.SpinWait.SpinUntil(Function() Hilo() IsNot Nothing, 30000))
+        Assert.True(Hilo().Join(60000))
+    End Sub
+
 End Class
 
-''' <summary>The month close and pre-close, run on GM62 (every entity's connection during these tests).</summary>
+''' <summary>The month close, run on GM62 (every entity's connection during these tests).</summary>
 <Collection("BaseDatos")>
 Public Class CierreTests
     Implements IClassFixture(Of BaseDatosGM62), IDisposable
@@ -23,26 +41,9 @@ Public Class CierreTests
         CapaDatos.Conectar.Conexion = Nothing
     End Sub
 
-    Private Shared Sub Control(ByVal Año As String, ByVal Mes As String)
-        Dim Control As New ControlMes With {.Año = Año, .Mes = Mes}
-        If Control.ValidarExistencia(1) Then Control.Modificar(1) Else Control.Insertar()
-    End Sub
-
-    Private Shared Function MesDeControl() As String
-        Dim Control As New ControlMes
-        Control.CargarControl()
-        Return Control.Año & Control.Mes
-    End Function
-
-    ''' <summary>Waits for the worker thread that a handler of ProcesoIniciado caught.</summary>
-    Private Shared Sub Esperar(ByVal Hilo As Func(Of Threading.Thread))
-        Assert.True(Threading.SpinWait.SpinUntil(Function() Hilo() IsNot Nothing, 30000))
-        Assert.True(Hilo().Join(60000))
-    End Sub
-
     <Fact>
     Public Sub ElCierreLlevaSaldosYCuentasAlMesSiguienteYAvanzaElMes()
-        Control("2089", "12")
+        BaseDatosGM62.Control("2089", "12")
         Call New Movimientos With {.Bodega = "C1", .Mes = "208912", .Ccostos = "CC", .Referencia = "CI1", .SaldoInicial = 10, .Compras = 5, .EntradasEspeciales = 2,
                                    .Ventas = 4, .SalidasEspeciales = 1, .FechaUltimaCompra = Today}.Insertar()
         Kardex("C1", "208912", "CI2", 6)
@@ -66,13 +67,13 @@ Public Class CierreTests
         AddHandler Cierre.ActualizarInfo, Sub(Fila, Indice2, Indice3, Indice4) Eventos.Add("fila " & Fila)
         AddHandler Cierre.Finalizado, Sub() Eventos.Add("fin")
         Cierre.IniciarSubproceso()
-        Esperar(Function() Hilo)
+        BaseDatosGM62.Esperar(Function() Hilo)
 
         Assert.Equal(Filas + 2, Eventos.Count)
         Assert.Equal("inicio " & (Filas - 1), Eventos(0))
         Assert.Equal("fila " & (Filas - 1), Eventos(Filas))
         Assert.Equal("fin", Eventos.Last())
-        Assert.Equal("209001", MesDeControl())
+        Assert.Equal("209001", BaseDatosGM62.MesDeControl())
 
         Assert.Equal(12D, Existencias("C1", "209001", "CI1").SaldoInicial)
         Assert.Equal(0D, Existencias("C1", "209001", "CI1").Ventas)
@@ -93,7 +94,7 @@ Public Class CierreTests
 
     <Fact>
     Public Sub DetenerElCierreEnCursoLoDeshaceTodo()
-        Control("2087", "03")
+        BaseDatosGM62.Control("2087", "03")
         Kardex("C2", "208703", "CI5", 4)
         Dim Hilo As Threading.Thread = Nothing
         Dim Cierre As New Cierre
@@ -103,11 +104,11 @@ Public Class CierreTests
                                            End Sub
         Using Cajas As New Dialogos
             Cierre.IniciarSubproceso()
-            Esperar(Function() Hilo)
+            BaseDatosGM62.Esperar(Function() Hilo)
             Assert.Equal(1, Cajas.Cerrados)
         End Using
 
-        Assert.Equal("208703", MesDeControl())
+        Assert.Equal("208703", BaseDatosGM62.MesDeControl())
         Assert.False(New Movimientos().ValidarExistencia("C2", "208704", "CC", "CI5"))
     End Sub
 
@@ -143,33 +144,6 @@ Public Class CierreTests
         Assert.Equal(0, Cierre.RecibirEntrada("1", "CA4", 6, "208601"))
         Assert.Equal(1, Cierre.RecibirEntrada("1", "CA4", 8, "208601"))
         Assert.Equal(8D, Saldos.CargarKardexSaldosPorBodegaB("208601", "CA4", "001"))
-    End Sub
-
-    <Fact>
-    Public Sub ElPrecierreLlevaLosSaldosSinAvanzarElMes()
-        Control("2088", "06")
-        Kardex("C3", "208806", "CP1", 10, Entradas:=3, Ventas:=4)
-        Dim Finalizado As Boolean, Hilo As Threading.Thread = Nothing
-        Dim Precierre As New PreCierre
-        AddHandler Precierre.ProcesoIniciado, Sub(Total1, Total2, Total3, Total4) Hilo = Threading.Thread.CurrentThread
-        AddHandler Precierre.Finalizado, Sub() Finalizado = True
-        Precierre.IniciarSubproceso()
-        Esperar(Function() Hilo)
-
-        Assert.True(Finalizado)
-        Assert.Equal(9D, Existencias("C3", "208807", "CP1").SaldoInicial)
-        Assert.Equal("208806", MesDeControl())
-    End Sub
-
-    <Fact>
-    Public Sub ElConteoDelPrecierreSacaLoQueSobra()
-        Producto("CP2")
-        Kardex("002", "208602", "CP2", 12)
-        Dim Precierre As New PreCierre
-        Assert.Equal(0, Precierre.RecibirEntrada("2", "CP9", 5, "208602"))
-        Assert.Equal(1, Precierre.RecibirEntrada("2", "CP2", 9, "208602"))
-        Assert.Equal(3D, Existencias("002", "208602", "CP2").SalidasEspeciales)
-        Assert.Equal(9D, New Movimientos().CargarKardexSaldosPorBodegaB("208602", "CP2", "002"))
     End Sub
 
 End Class
