@@ -5,7 +5,7 @@ Public Class TBLCOSTOS
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLCOSTOS", Nothing, New String() {"Codigo"})
+        MyBase.New("TBLCOSTOS", "ID", New String() {"ID"})
         ConnectionString = Conectar.Conexion
     End Sub
 
@@ -17,8 +17,8 @@ Public Class TBLCOSTOS
         Public ReadOnly Property ID As WhereParameter = Add("ID")
     End Class
 
-    Public Function LoadByPrimaryKey(ByVal Codigo As String) As Boolean
-        Return LoadByKeys(Codigo)
+    Public Function LoadByPrimaryKey(ByVal ID As Integer) As Boolean
+        Return LoadByKeys(ID)
     End Function
 
     Public Property BODEGA() As String
@@ -54,15 +54,6 @@ Public Class TBLCOSTOS
         End Get
         Set(ByVal Value As Decimal)
             SetColumn("COSTOPONDERADO", Value)
-        End Set
-    End Property
-
-    Public Property Codigo() As String
-        Get
-            Return GetColumn("Codigo")
-        End Get
-        Set(ByVal Value As String)
-            SetColumn("Codigo", Value)
         End Set
     End Property
 

@@ -166,11 +166,11 @@ Public Class TBLEMPRESAS
         End Set
     End Property
 
-    Public Property Motor() As String
+    Public Property Motor() As Decimal
         Get
             Return GetColumn("Motor")
         End Get
-        Set(ByVal Value As String)
+        Set(ByVal Value As Decimal)
             SetColumn("Motor", Value)
         End Set
     End Property

@@ -54,11 +54,11 @@ Public Class TBLPROVEEDORES
         End Set
     End Property
 
-    Public Property CALIFICACION() As String
+    Public Property CALIFICACION() As Decimal
         Get
             Return GetColumn("CALIFICACION")
         End Get
-        Set(ByVal Value As String)
+        Set(ByVal Value As Decimal)
             SetColumn("CALIFICACION", Value)
         End Set
     End Property
