@@ -752,6 +752,7 @@ Public Class Clientes
             _RetenedorIca = .RetenedorIca
             _CuentaContable = .CuentaContable
             _RegimenComun = .RegimenComun
+            _RegimenSimplificado = .RegimenSimplificado
             _DireccionEntrega = .DireccionEntrega
             _Clasificacion = .Clasificacion
             _Observaciones = .Observaciones

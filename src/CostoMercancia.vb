@@ -214,7 +214,27 @@ Public Class CostoMercancia
         With loTable
 
             .AddNew()
-
+            .Id = _Id
+            .Bodega = _Bodega
+            .Mes = _Mes
+            .Ccostos = _Ccostos
+            .Referencia = _Referencia
+            .Numero = _Numero
+            .Ensamblado = _Ensamblado
+            .Fecha = _Fecha
+            .Saldo_inicial = _SaldoInicial
+            .Costo_inicial = _CostoInicial
+            .Saldo_acumulado = _SaldoAcumulado
+            .Cantidad = _Cantidad
+            .Valor = _Valor
+            .Descuento = _Descuento
+            .Costo_mercancia = _CostoMercancia
+            .Ultimo_costo = _UltimoCosto
+            .Orden = _Orden
+            .Anulado = _Anulado
+            .Costo_inicial_ajustado = _CostoInicialAjustado
+            .Costo_mercancia_ajustado = _CostoMercanciaAjustado
+            .Ultimo_costo_ajustado = _UltimoCostoAjustado
             .Save()
 
         End With

@@ -672,7 +672,7 @@ Public Class Proveedores
             _GranContribuyente = .GRANCONTRIBUYENTE
             _AutoRetenedor = .AUTORETENEDOR
             _Simplificado = .SIMPLIFICADO
-            _TipoProveedor = CDec(Localizacion)
+            _TipoProveedor = CDec(.LOCALIZACION)
             _Clasificacion = .CLASIFICACION
             _Persona = .PERSONA
             _Sector = .SECTOR
