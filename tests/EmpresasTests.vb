@@ -31,4 +31,21 @@ Public Class EmpresasTests
         Assert.Equal(0, Empresa.ListarTodos().Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub ModificarEscribeTodosLosCamposDesdeLosDelObjeto()
+        Registrar("E3", "Hilanderia del Norte")
+        Try
+            Dim Empresa As New Empresas With {.Nombre = "Hilanderia del Norte SAS", .Motor = "2"}
+            Empresa.Modificar("E3")
+            Dim Cargada As New Empresas
+            Cargada.CargarEmpresa("E3")
+            Assert.Equal("Hilanderia del Norte SAS", Cargada.Nombre)
+            Assert.Equal(2D, CDec(Cargada.Motor))
+            Assert.Null(Cargada.Nit)
+            Assert.Null(Cargada.Loginbd)
+        Finally
+            Call New Empresas().Eliminar("E3")
+        End Try
+    End Sub
+
 End Class
