@@ -15,7 +15,7 @@ CREATE TABLE TBLEMPRESAS (
     Enviarfacturacioncartera INT NULL,
     Grancontribuyente INT NULL,
     Loginbd VARCHAR(255) NULL,
-    Motor DECIMAL(18,2) NULL,
+    Motor DECIMAL(18,0) NULL,
     Nit VARCHAR(255) NULL,
     Nombre VARCHAR(255) NULL,
     PBVCompras INT NULL,

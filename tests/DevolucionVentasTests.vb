@@ -36,7 +36,7 @@ Public Class DevolucionVentasTests
 
     <Fact>
     Public Sub AnularVuelveASacarLasCantidadesDelInventarioYBorraLaCuenta()
-        Ventas.Existencias("R6A", 10, 4)
+        Ventas.Surtir("R6A", 10, 4)
         Try
             Dim Devolucion As DevolucionVentas = Nueva("96800003", "N22")
             Linea("96800003", "R6A", 2)
@@ -46,7 +46,7 @@ Public Class DevolucionVentasTests
             Devolucion.Eliminar("96800003", "LUIS")
 
             Assert.Equal(6D, Ventas.Vendidas("R6A"))
-            Assert.Equal({"R6A 9 4 6 2 0 4", "R6B 9 4 0 1 0 -1"}, Ventas.Historial("96800003"))
+            Assert.Equal({"R6A 9 4 6 2 0 4", "R6B 9 4 0 1 0 -1"}, Ventas.HistorialVenta("96800003"))
             Assert.False(New CuentasxCobrar().ValidarExistencia("96800003", "203006"))
             Dim Cargada As New DevolucionVentas
             Cargada.CargarEncabezado("96800003")

@@ -47,7 +47,7 @@ Public Class FacturasTests
 
     <Fact>
     Public Sub AnularDevuelveLasCantidadesAlInventarioYBorraLaCuenta()
-        Ventas.Existencias("R6A", 10, 4)
+        Ventas.Surtir("R6A", 10, 4)
         Try
             Dim Factura As Facturas = Nueva("96100003", "N62", "FV6")
             Linea("96100003", "R6A", 3)
@@ -57,7 +57,7 @@ Public Class FacturasTests
             Factura.Eliminar("96100003", "203006")
 
             Assert.Equal(1D, Ventas.Vendidas("R6A"))
-            Assert.Equal({"R6A 1 4 6 3 0 9", "R6B 1 4 0 2 0 2"}, Ventas.Historial("96100003"))
+            Assert.Equal({"R6A 1 4 6 3 0 9", "R6B 1 4 0 2 0 2"}, Ventas.HistorialVenta("96100003"))
             Assert.False(New CuentasxCobrar().ValidarExistencia("96100003", "203006"))
             Dim Cargada As New Facturas
             Cargada.CargarEncabezado("96100003")
@@ -70,7 +70,7 @@ Public Class FacturasTests
 
     <Fact>
     Public Sub LasLineasSeCarganModificanYAlBorrarseDevuelvenInventario()
-        Ventas.Existencias("R6A", 20, 8)
+        Ventas.Surtir("R6A", 20, 8)
         Try
             Nueva("96100004", "N63", "FV6")
             Dim Primera As Integer = Linea("96100004", "R6A", 5)
@@ -88,7 +88,7 @@ Public Class FacturasTests
 
             Assert.Equal({"R6C"}, Detalle.CargarDetalles("96100004").Rows.Cast(Of DataRow).Select(Function(Fila) CStr(Fila("REFERENCIA"))))
             Assert.Equal(2D, Ventas.Vendidas("R6A"))
-            Assert.Equal({"R6A 1 4 12 6 0 18"}, Ventas.Historial("96100004"))
+            Assert.Equal({"R6A 1 4 12 6 0 18"}, Ventas.HistorialVenta("96100004"))
         Finally
             Ventas.Ejecutar("DELETE FROM TBLDETALLESFACTURAS WHERE NUMERO = '96100004'", "DELETE FROM TBLFACTURAS WHERE NUMERO = '96100004'")
             Ventas.BorrarInventario("96100004")
@@ -164,7 +164,8 @@ Friend Module Ventas
         Return Objeto
     End Function
 
-    Friend Sub Existencias(ByVal Referencia As String, ByVal Inicial As Decimal, ByVal Vendidas As Decimal)
+    ''' <summary>A product with its ledger row in warehouse B6, month 203006: opening stock and sales.</summary>
+    Friend Sub Surtir(ByVal Referencia As String, ByVal Inicial As Decimal, ByVal Vendidas As Decimal)
         Call New Productos With {.Referencia = Referencia, .Nombre = "Articulo " & Referencia, .FechaNuevoPbv = #6/1/2030#}.Insertar()
         Call New Movimientos With {.Bodega = "B6", .Mes = "203006", .Ccostos = "CC", .Referencia = Referencia, .SaldoInicial = Inicial, .Ventas = Vendidas, .FechaUltimaCompra = #6/1/2030#}.Insertar()
     End Sub
@@ -181,7 +182,7 @@ Friend Module Ventas
     End Function
 
     ''' <summary>The stock history of a document: reference, module, process, opening, added, taken and final balances.</summary>
-    Friend Function Historial(ByVal Numero As String) As IEnumerable(Of String)
+    Friend Function HistorialVenta(ByVal Numero As String) As IEnumerable(Of String)
         Return Consultar("SELECT Referencia, Modulo, Proceso, SaldoInicial, Suma, Resta, SaldoFinal FROM TBLHISTORIALMOVIMIENTOS WHERE Numero = '" & Numero & "' ORDER BY Referencia")
     End Function
 

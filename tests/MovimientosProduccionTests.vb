@@ -41,8 +41,8 @@ Public Class MovimientosProduccionTests
     <Fact>
     Public Sub TotalSalidasEspecialesSumaLasLineasDeLaReferenciaBodegaYMes()
         Dim Salidas As New List(Of Tuple(Of String, String, String, Decimal)) From {
-            Tuple.Create("MPS-1", "MPB1", "2024-09", 5D), Tuple.Create("MPS-1", "MPB1", "2024-09", 2.5D),
-            Tuple.Create("MPS-2", "MPB1", "2024-10", 7D), Tuple.Create("MPS-3", "MPB2", "2024-09", 11D)}
+            Tuple.Create("91001", "MPB1", "2024-09", 5D), Tuple.Create("91001", "MPB1", "2024-09", 2.5D),
+            Tuple.Create("91002", "MPB1", "2024-10", 7D), Tuple.Create("91003", "MPB2", "2024-09", 11D)}
         For Each Numero As String In Salidas.Select(Function(S) S.Item1).Distinct()
             Dim S As Tuple(Of String, String, String, Decimal) = Salidas.First(Function(X) X.Item1 = Numero)
             Call New SalidasEspeciales With {.Numero = Numero, .Bodega = S.Item2, .Mes = S.Item3, .Fecha = #9/1/2024#, .FechaCreacion = #9/1/2024#}.InsertarEncabezado()
@@ -50,7 +50,7 @@ Public Class MovimientosProduccionTests
         For Each S As Tuple(Of String, String, String, Decimal) In Salidas
             Call New DetallesSalidasEspeciales With {.Numero = S.Item1, .Referencia = "MPREF", .Cantidad = S.Item4}.InsertarDetalle()
         Next
-        Call New DetallesSalidasEspeciales With {.Numero = "MPS-1", .Referencia = "MPOTRA", .Cantidad = 100}.InsertarDetalle()
+        Call New DetallesSalidasEspeciales With {.Numero = "91001", .Referencia = "MPOTRA", .Cantidad = 100}.InsertarDetalle()
 
         Dim Mov As New MovimientosProduccion
         Assert.Equal(7.5D, Mov.TotalSalidasEspeciales("MPREF", "MPB1", "2024-09"))

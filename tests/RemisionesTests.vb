@@ -52,14 +52,14 @@ Public Class RemisionesTests
 
     <Fact>
     Public Sub AnularDevuelveLasCantidadesAlInventario()
-        Ventas.Existencias("R6A", 10, 5)
+        Ventas.Surtir("R6A", 10, 5)
         Try
             Dim Remision As Remisiones = Nueva("96500003", "N52")
             Linea("96500003", "R6A", 2)
             Linea("96500003", "R6B", 1)
             Remision.Eliminar("96500003")
             Assert.Equal(3D, Ventas.Vendidas("R6A"))
-            Assert.Equal({"R6A 3 4 5 2 0 7", "R6B 3 4 0 1 0 1"}, Ventas.Historial("96500003"))
+            Assert.Equal({"R6A 3 4 5 2 0 7", "R6B 3 4 0 1 0 1"}, Ventas.HistorialVenta("96500003"))
             Dim Cargada As New Remisiones
             Cargada.CargarEncabezado("96500003")
             Assert.True(Cargada.Anulado)
@@ -71,7 +71,7 @@ Public Class RemisionesTests
 
     <Fact>
     Public Sub LasLineasSeCarganModificanYAlBorrarseDevuelvenInventario()
-        Ventas.Existencias("R6A", 10, 6)
+        Ventas.Surtir("R6A", 10, 6)
         Try
             Nueva("96500004", "N53")
             Dim Primera As Integer = Linea("96500004", "R6A", 3)
@@ -88,7 +88,7 @@ Public Class RemisionesTests
 
             Assert.Equal({"R6C"}, Detalle.CargarDetalles("96500004").Rows.Cast(Of DataRow).Select(Function(Fila) CStr(Fila("Referencia"))))
             Assert.Equal(2D, Ventas.Vendidas("R6A"))
-            Assert.Equal({"R6A 3 3 4 4 0 8"}, Ventas.Historial("96500004"))
+            Assert.Equal({"R6A 3 3 4 4 0 8"}, Ventas.HistorialVenta("96500004"))
         Finally
             Ventas.Ejecutar("DELETE FROM TBLREMISIONES WHERE Nit = 'N53'", "DELETE FROM TBLDETALLESREMISIONES WHERE Numero = '96500004'")
             Ventas.BorrarInventario("96500004")
