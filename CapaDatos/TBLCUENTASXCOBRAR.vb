@@ -2,7 +2,7 @@
 ''' The TBLCUENTASXCOBRAR table.
 ''' </summary>
 Public Class TBLCUENTASXCOBRAR
-    Inherits SqlClientEntity
+    Inherits EntidadGenerica
 
     Public Sub New()
         MyBase.New("TBLCUENTASXCOBRAR", Nothing, New String() {"Numero", "Mes"})
@@ -183,12 +183,6 @@ Public Class TBLCUENTASXCOBRAR
     ''' </summary>
     Public Function RetornarFacturasVencidas(ByVal Nit As String, ByVal Mes As String) As Integer
         Return CInt(LoadFromRawSql("SELECT COUNT(*) FROM [TBLCUENTASXCOBRAR] WHERE Nit = {0} AND Mes = {1} AND Vencimiento < {2} AND Valor + Saldo_ini_mes + Debitos - Creditos > 0", Nit, Mes, Date.Today))
-    End Function
-
-    ''' <summary>The rows that the caller's SQL returns, in a DataTable named NombreTabla.</summary>
-    Public Function CargarDataTableGenerico(ByVal Sql As String, ByVal NombreTabla As String) As DataTable
-        LoadFromRawSql(Sql)
-        Return DefaultView.ToTable(NombreTabla)
     End Function
 
 End Class

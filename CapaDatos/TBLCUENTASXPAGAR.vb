@@ -2,7 +2,7 @@
 ''' The TBLCUENTASXPAGAR table.
 ''' </summary>
 Public Class TBLCUENTASXPAGAR
-    Inherits SqlClientEntity
+    Inherits EntidadGenerica
 
     Public Sub New()
         MyBase.New("TBLCUENTASXPAGAR", Nothing, New String() {"Numero", "Mes", "Nit"})
@@ -187,11 +187,5 @@ Public Class TBLCUENTASXPAGAR
             Return If(Total Is Nothing, 0D, CDec(Total))
         End Get
     End Property
-
-    ''' <summary>The rows that the caller's SQL returns, in a DataTable named NombreTabla.</summary>
-    Public Function CargarDataTableGenerico(ByVal Sql As String, ByVal NombreTabla As String) As DataTable
-        LoadFromRawSql(Sql)
-        Return DefaultView.ToTable(NombreTabla)
-    End Function
 
 End Class

@@ -2,7 +2,7 @@
 ''' The TBLFACTURAS table.
 ''' </summary>
 Public Class TBLFACTURAS
-    Inherits SqlClientEntity
+    Inherits EntidadGenerica
 
     Public Sub New()
         MyBase.New("TBLFACTURAS", Nothing, New String() {"NUMERO"})
@@ -461,23 +461,6 @@ Public Class TBLFACTURAS
             LoadFromRawSql("SELECT * FROM [TBLFACTURAS] WHERE NUMERO LIKE {0} AND DOCUMENTO = {1} ORDER BY NUMERO", "%" & Numero & "%", Consecutivo)
         End If
         Return DefaultView.ToTable()
-    End Function
-
-    ''' <summary>The rows that the caller's SQL returns, in a DataTable named NombreTabla.</summary>
-    Public Function CargarDataTableGenerico(ByVal Sql As String, ByVal NombreTabla As String) As DataTable
-        LoadFromRawSql(Sql)
-        Return DefaultView.ToTable(NombreTabla)
-    End Function
-
-    ''' <summary>The column names of the table NombreTabla, in order, one a row in COLUMN_NAME.</summary>
-    Public Function NombreColumnasGenerico(ByVal NombreTabla As String) As DataTable
-        LoadFromRawSql("SELECT * FROM [" & NombreTabla.Replace("]", "]]") & "] WHERE 1 = 0")
-        Dim Columnas As New DataTable(NombreTabla)
-        Columnas.Columns.Add("COLUMN_NAME", GetType(String))
-        For Each Columna As DataColumn In DefaultView.Table.Columns
-            Columnas.Rows.Add(Columna.ColumnName)
-        Next
-        Return Columnas
     End Function
 
 End Class

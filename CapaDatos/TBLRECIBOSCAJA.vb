@@ -2,7 +2,7 @@
 ''' The TBLRECIBOSCAJA table.
 ''' </summary>
 Public Class TBLRECIBOSCAJA
-    Inherits SqlClientEntity
+    Inherits EntidadGenerica
 
     Public Sub New()
         MyBase.New("TBLRECIBOSCAJA", Nothing, New String() {"Numero"})
@@ -174,23 +174,6 @@ Public Class TBLRECIBOSCAJA
     ''' <summary>The highest NUMERO in TBLRECIBOSCAJA, the number of the last cash receipt inserted; 0 when there is none.</summary>
     Public Function UltimoFacturaInsertada() As Integer
         Return CInt(If(LoadFromRawSql("SELECT MAX(CAST(NUMERO AS INT)) FROM [TBLRECIBOSCAJA]"), 0))
-    End Function
-
-    ''' <summary>The rows that the caller's SQL returns, in a DataTable named NombreTabla.</summary>
-    Public Function CargarDataTableGenerico(ByVal Sql As String, ByVal NombreTabla As String) As DataTable
-        LoadFromRawSql(Sql)
-        Return DefaultView.ToTable(NombreTabla)
-    End Function
-
-    ''' <summary>The column names of the table NombreTabla, in order, one a row in COLUMN_NAME.</summary>
-    Public Function NombreColumnasGenerico(ByVal NombreTabla As String) As DataTable
-        LoadFromRawSql("SELECT * FROM [" & NombreTabla.Replace("]", "]]") & "] WHERE 1 = 0")
-        Dim Columnas As New DataTable(NombreTabla)
-        Columnas.Columns.Add("COLUMN_NAME", GetType(String))
-        For Each Columna As DataColumn In DefaultView.Table.Columns
-            Columnas.Rows.Add(Columna.ColumnName)
-        Next
-        Return Columnas
     End Function
 
 End Class
