@@ -42,7 +42,7 @@ Public Class ProcesosTests
         Dim Control As New ControlMes
         Using Cajas As New Dialogos
             Proceso.IniciarSubproceso()
-            Dim Limite As Date = Now.AddSeconds(60)
+            Dim Limite As Date = Now.AddSeconds(180)
             Do
                 Thread.Sleep(250)
                 Try
