@@ -5,7 +5,12 @@ Public Class TBLFACTURASTMP
     Inherits SqlClientEntity
 
     Public Sub New()
-        MyBase.New("TBLFACTURASTMP", Nothing, New String() {"NUMERO"})
+        Me.New("TBLFACTURASTMP")
+    End Sub
+
+    ''' <summary>For a table with the same columns, such as TBLFACTURASR.</summary>
+    Protected Sub New(ByVal Tabla As String)
+        MyBase.New(Tabla, Nothing, New String() {"NUMERO"})
         ConnectionString = Conectar.Conexion
     End Sub
 
