@@ -396,4 +396,9 @@ Public Class TBLPRODUCTOS
         Return DefaultView.ToTable()
     End Function
 
+    ''' <summary>How many products there are: the count that ListarPaginarPorReferencia pages through.</summary>
+    Public Function TotalRegistros() As Integer
+        Return CInt(LoadFromRawSql("SELECT COUNT(*) FROM [TBLPRODUCTOS]"))
+    End Function
+
 End Class

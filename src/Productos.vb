@@ -633,7 +633,8 @@ Public Class Productos
     'Traer Total Registros
     Public Function TotalRegistros() As Integer
         Dim Valor As Integer
-
+        Dim Objeto As New TBLPRODUCTOS
+        Valor = Objeto.TotalRegistros()
         Return Valor
     End Function
 End Class

@@ -57,6 +57,24 @@ Public Class ProductosTests
     End Sub
 
     <Fact>
+    Public Sub TotalRegistrosCuentaLosProductos()
+        Dim Producto As New Productos
+        Dim Antes As Integer = Producto.TotalRegistros()
+        For i As Integer = 1 To 3
+            Registrar("PT-" & i, "Media " & i, "")
+        Next
+        Try
+            Assert.Equal(Antes + 3, Producto.TotalRegistros())
+            Producto.Eliminar("PT-1")
+            Assert.Equal(Antes + 2, Producto.TotalRegistros())
+        Finally
+            For i As Integer = 1 To 3
+                Call New Productos().Eliminar("PT-" & i)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ElMovimientoDelMesDaElSaldoDeCadaBodega()
         Call New Movimientos With {.Bodega = "B1", .Mes = "202403", .Ccostos = "CC", .Referencia = "PK-1", .SaldoInicial = 10, .Compras = 25,
             .EntradasEspeciales = 3, .Ventas = 12, .SalidasEspeciales = 1, .FechaUltimaCompra = #3/5/2024#}.Insertar()
