@@ -95,7 +95,7 @@ Public Class ControlDiarioOperariosBO
     End Property
 
     ''' <summary>
-    ''' The caller supplies Consecutivo; it is written as set on this object.
+    ''' The database numbers the new row: the Consecutivo set on this object is not stored.
     ''' </summary>
     Public Sub Insertar()
         Dim ControlDiarioOperarios As New CapaDatos.ControlDiarioOperariosDAL

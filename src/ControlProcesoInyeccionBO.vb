@@ -130,8 +130,8 @@ Public Class ControlProcesoInyeccionBO
 
 #Region "Funciones"
 ''' <summary>
-''' Writes a new row from the current fields, Consecutivo included. It returns Consecutivo as the
-''' data object holds it after Save.
+''' Writes a new row from the current fields. It returns Consecutivo as the data object holds it
+''' after Save: the number the database gave the row.
 ''' </summary>
 Public Function Insertar() As Integer
         Dim _ControlProcesoInyeccionDAL = New ControlProcesoInyeccionDAL()

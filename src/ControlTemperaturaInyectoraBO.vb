@@ -99,7 +99,7 @@ Public Function Insertar() As Integer
     End Function
 
     ''' <summary>
-    ''' The parameter only selects the row. All columns, Consecutivo included, are overwritten from
+    ''' The parameter only selects the row. All columns but Consecutivo are overwritten from
     ''' this object's fields, so load with Cargar or set every property first.
     ''' </summary>
     Public Sub Modificar(ByVal Consecutivo As Integer)

@@ -74,8 +74,8 @@ Public Class CotizacionesClientesBO
     End Function
 
     ''' <summary>
-    ''' The argument selects the row, and Me._Consecutivo is then written over its key. Both must
-    ''' hold the same value to leave the key unchanged.
+    ''' The argument selects the row. Me._Consecutivo is assigned too, but the key, numbered by the
+    ''' database, never changes.
     ''' </summary>
     Public Sub Modificar(ByVal Consecutivo As Integer)
         Dim dtauCotizacionesClientes As New CotizacionesClientesDAL

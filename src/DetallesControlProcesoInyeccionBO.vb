@@ -239,8 +239,7 @@ Public Class DetallesControlProcesoInyeccionBO
 
 #Region "Funciones"
 ''' <summary>
-''' Id is written from the field along with every other column, so the caller supplies the key
-''' value.
+''' Every column but Id is written from the fields: the database numbers the new row.
 ''' </summary>
 Public Sub Insertar()
         Dim _DetallesControlProcesoInyeccionDAL = New DetallesControlProcesoInyeccionDAL()

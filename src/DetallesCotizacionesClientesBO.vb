@@ -114,8 +114,8 @@ Public Class DetallesCotizacionesClientesBO
     End Sub
 
     ''' <summary>
-    ''' The argument finds the row, then Me._Id is written over its Id. A different _Id changes the
-    ''' row's key.
+    ''' The argument finds the row. Me._Id is assigned too, but the row's key, numbered by the
+    ''' database, never changes.
     ''' </summary>
     Public Sub Modificar(ByVal Id As Integer)
         Dim dtauDetallesCotizacionesClientes As New DetallesCotizacionesClientesDAL

@@ -130,7 +130,7 @@ Public Class DetallesEncuestaSatisfaccionClientesBO
     ''' para insertar un nuevo DetallesEncuestaSatisfaccionClientes con 
     ''' los datos que tiene la clase</remarks>
     Public Sub Insertar()
-        ' Every column, Id included, is written from the properties. An Integer property that
+        ' Every column but Id is written from the properties. An Integer property that
         ' was never set is sent as 0 and a String one as Nothing.
         Dim DetallesEncuestaSatisfaccionClientes As New DetallesEncuestaSatisfaccionClientesDAL()
 

@@ -128,7 +128,7 @@ Public Class DetallesOrdenesComprasBO
     ''' para insertar un nuevo DetallesOrdenesCompras con 
     ''' los datos que tiene la clase</remarks>
     Public Sub Insertar()
-        ' All columns, Id included, come from the properties. Unset Decimal and Integer values
+        ' All columns but Id come from the properties. Unset Decimal and Integer values
         ' are written as 0 and unset String values as Nothing.
         Dim DetallesOrdenesCompras As New DetallesOrdenesComprasDAL()
 

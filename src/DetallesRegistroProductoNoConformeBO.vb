@@ -122,7 +122,7 @@ Public Class DetallesRegistroProductoNoConformeBO
     End Property
 
     ''' <summary>
-    ''' Writes every property, Id included, to a new row. The caller must set them all before
+    ''' Writes every property but Id to a new row. The caller must set them all before
     ''' calling.
     ''' </summary>
     Public Sub Insertar()

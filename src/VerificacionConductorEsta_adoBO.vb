@@ -76,8 +76,8 @@ Public Function Insertar() As Integer
 End Function
 
 ''' <summary>
-''' The argument picks the stored row and the field then overwrites Consecutivo, so a field value
-''' that differs from the argument changes the key itself.
+''' The argument picks the stored row. The field is assigned to Consecutivo too, but the key,
+''' numbered by the database, never changes.
 ''' </summary>
 Public Sub Modificar(ByVal Consecutivo As Integer)
     Dim oVerificacionConductorEstañadoDAL As New VerificacionConductorEstañadoDAL

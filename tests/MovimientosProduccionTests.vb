@@ -43,14 +43,18 @@ Public Class MovimientosProduccionTests
         Dim Salidas As New List(Of Tuple(Of String, String, String, Decimal)) From {
             Tuple.Create("91001", "MPB1", "2024-09", 5D), Tuple.Create("91001", "MPB1", "2024-09", 2.5D),
             Tuple.Create("91002", "MPB1", "2024-10", 7D), Tuple.Create("91003", "MPB2", "2024-09", 11D)}
-        For Each Numero As String In Salidas.Select(Function(S) S.Item1).Distinct()
-            Dim S As Tuple(Of String, String, String, Decimal) = Salidas.First(Function(X) X.Item1 = Numero)
-            Call New SalidasEspeciales With {.Numero = Numero, .Bodega = S.Item2, .Mes = S.Item3, .Fecha = #9/1/2024#, .FechaCreacion = #9/1/2024#}.InsertarEncabezado()
+        ' The headers are numbered by the database: each label stands for the number it gave.
+        Dim Numeros As New Dictionary(Of String, String)
+        For Each Etiqueta As String In Salidas.Select(Function(S) S.Item1).Distinct()
+            Dim S As Tuple(Of String, String, String, Decimal) = Salidas.First(Function(X) X.Item1 = Etiqueta)
+            Dim Encabezado As New SalidasEspeciales With {.Bodega = S.Item2, .Mes = S.Item3, .Fecha = #9/1/2024#, .FechaCreacion = #9/1/2024#}
+            Encabezado.InsertarEncabezado()
+            Numeros(Etiqueta) = Encabezado.UltimaInsertada()
         Next
         For Each S As Tuple(Of String, String, String, Decimal) In Salidas
-            Call New DetallesSalidasEspeciales With {.Numero = S.Item1, .Referencia = "MPREF", .Cantidad = S.Item4}.InsertarDetalle()
+            Call New DetallesSalidasEspeciales With {.Numero = Numeros(S.Item1), .Referencia = "MPREF", .Cantidad = S.Item4}.InsertarDetalle()
         Next
-        Call New DetallesSalidasEspeciales With {.Numero = "91001", .Referencia = "MPOTRA", .Cantidad = 100}.InsertarDetalle()
+        Call New DetallesSalidasEspeciales With {.Numero = Numeros("91001"), .Referencia = "MPOTRA", .Cantidad = 100}.InsertarDetalle()
 
         Dim Mov As New MovimientosProduccion
         Assert.Equal(7.5D, Mov.TotalSalidasEspeciales("MPREF", "MPB1", "2024-09"))

@@ -2,8 +2,8 @@
 
 ''' <summary>
 ''' Keeps a table's rows in a DataTable with a current row. Loads build parameterised T-SQL from
-''' the entity's Where and Query; Save writes the added, changed and deleted rows, reading back
-''' the identity column of added rows.
+''' the entity's Where and Query; Save writes the added, changed and deleted rows, leaving the
+''' identity column out of inserts and updates and reading it back for added rows.
 ''' </summary>
 Public MustInherit Class SqlClientEntity
 
@@ -141,7 +141,7 @@ Public MustInherit Class SqlClientEntity
                 Case DataRowState.Added
                     Dim Names As New List(Of String), Values As New List(Of String)
                     For Each Column As DataColumn In Table.Columns
-                        If Not Item.IsNull(Column) Then
+                        If Not Item.IsNull(Column) AndAlso Column.ColumnName <> IdentityColumn Then
                             Names.Add("[" & Column.ColumnName & "]")
                             Values.Add(AddParameter(Command, Item(Column)))
                         End If
@@ -160,7 +160,7 @@ Public MustInherit Class SqlClientEntity
                 Case DataRowState.Modified
                     Dim Changes As New List(Of String)
                     For Each Column As DataColumn In Table.Columns
-                        If Not Item(Column, DataRowVersion.Original).Equals(Item(Column, DataRowVersion.Current)) Then
+                        If Column.ColumnName <> IdentityColumn AndAlso Not Item(Column, DataRowVersion.Original).Equals(Item(Column, DataRowVersion.Current)) Then
                             Changes.Add("[" & Column.ColumnName & "] = " & AddParameter(Command, Item(Column)))
                         End If
                     Next
