@@ -41,6 +41,8 @@ Module Program
                 Return
             End Using
         Catch ex As SqlException When ex.Number = 4060
+            ' The pool keeps the failed login and would answer the next Open with it, unasked.
+            SqlConnection.ClearAllPools()
         End Try
         Dim Lotes As New List(Of String) From {"CREATE DATABASE " & Datos.InitialCatalog}
         Lotes.AddRange(Regex.Split(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "db.sql")), "^GO", RegexOptions.IgnoreCase Or RegexOptions.Multiline))
