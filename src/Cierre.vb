@@ -126,10 +126,10 @@ Public Class Cierre
                     If CuentasCobrar.Mes = MesActual Then
                         ' A row with Saldo_inicial = 1 was carried in by an earlier closing, so
                         ' its open amount sits in Saldo_ini_mes and its Valor is 0. It is settled
-                        ' when credits equal that carried amount, and a settled row is not carried
-                        ' again.
+                        ' when credits equal that carried amount plus debits, and a settled row is
+                        ' not carried again.
                         If CuentasCobrar.Saldo_inicial = 1 Then
-                            If CuentasCobrar.Saldo_ini_mes = CuentasCobrar.Creditos Then
+                            If CuentasCobrar.Saldo_ini_mes + CuentasCobrar.Debitos = CuentasCobrar.Creditos Then
 
                             Else
                                 PeriodoNuevo = AñoNuevo.ToString & MesNuevo.ToString
@@ -168,9 +168,9 @@ Public Class Cierre
                             End If
                         Else
                             ' A row raised in this month keeps its amount in Valor, so it is
-                            ' settled when credits equal Valor. Only unsettled rows reach the next
-                            ' period.
-                            If CuentasCobrar.Valor = CuentasCobrar.Creditos Then
+                            ' settled when credits equal Valor plus debits. Only unsettled rows
+                            ' reach the next period.
+                            If CuentasCobrar.Valor + CuentasCobrar.Debitos = CuentasCobrar.Creditos Then
 
                             Else
                                 PeriodoNuevo = AñoNuevo.ToString & MesNuevo.ToString
@@ -217,7 +217,7 @@ Public Class Cierre
 
                     If CuentasPagar.Mes = MesActual Then
                         If CuentasPagar.Saldo_inicial = 1 Then
-                            If CuentasPagar.Saldo_ini_mes = CuentasPagar.Creditos Then
+                            If CuentasPagar.Saldo_ini_mes + CuentasPagar.Creditos = CuentasPagar.Debitos Then
 
                             Else
                                 PeriodoNuevo = AñoNuevo.ToString & MesNuevo.ToString
@@ -252,8 +252,8 @@ Public Class Cierre
                             End If
                         Else
                             ' An original payable is settled when debits, not credits, reach
-                            ' Valor.
-                            If CuentasPagar.Valor = CuentasPagar.Debitos Then
+                            ' Valor plus credits.
+                            If CuentasPagar.Valor + CuentasPagar.Creditos = CuentasPagar.Debitos Then
 
                             Else
                                 PeriodoNuevo = AñoNuevo.ToString & MesNuevo.ToString

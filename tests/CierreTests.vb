@@ -86,7 +86,8 @@ Public Class CierreTests
         Assert.Equal(900D, Cobrar.SaldoInicioMes)
         Assert.Equal(1D, Cobrar.SaldoInicial)
         Assert.Equal(0D, Cobrar.Valor)
-        Assert.False(Cobrar.ValidarExistencia("FC2", "209001"))
+        Cobrar.CargarEncabezado("FC2", "209001")
+        Assert.Equal(200D, Cobrar.SaldoInicioMes)
         Dim Pagar As New CuentasxPagar
         Pagar.CargarEncabezado("FP1", "209001", "N2")
         Assert.Equal(350D, Pagar.SaldoInicioMes)
