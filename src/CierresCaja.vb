@@ -232,6 +232,7 @@ Public Class CierresCaja
             .Where.Terminal.Value = Terminal
             .Where.Terminal.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
             .Query.Load("AND")
+            If .RowCount = 0 Then Exit Sub
 
             _Terminal = .Terminal
             _Inicial = .Inicial
