@@ -255,6 +255,8 @@ Public Class CuentasxPagar
     With New TBLCUENTASXPAGAR
       .Where.Documento.Value = Numero
       .Where.Documento.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
+      .Where.Mes.Value = Mes
+      .Where.Mes.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
       .Query.Load("AND")
       .Zona = _Zona
       .Anulado = _Anulado

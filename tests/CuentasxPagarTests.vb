@@ -19,6 +19,7 @@ Public Class CuentasxPagarTests
     Public Sub RegistraModificaBuscaAnulaYBorraCuentasPorPagar()
         Registrar("CP81", "NIT93", 1000, "GA81")
         Registrar("CP82", "NIT93", 400)
+        Registrar("CN83", "NIT94", 700, "GA81", "04")
         Dim Cuenta As New CuentasxPagar
         Assert.True(Cuenta.ValidarExistencia("CP81", "03", "NIT93"))
         Assert.False(Cuenta.ValidarExistencia("CP81", "04", "NIT93"))
@@ -35,6 +36,9 @@ Public Class CuentasxPagarTests
         PorDocumento.Valor = 900
         PorDocumento.ModificarPorDocumento("GA81", "03")
         Assert.Equal(900D, Cargar("CP81", "NIT93").Valor)
+        Dim OtroMes As New CuentasxPagar
+        OtroMes.CargarEncabezado("CN83", "04", "NIT94")
+        Assert.Equal(700D, OtroMes.Valor)
 
         Assert.Equal(2, Cuenta.ListarPorNumero("CP8").Rows.Count)
         Assert.Equal(1, Cuenta.ListarPorNumeroMes("CP82", "03").Rows.Count)
