@@ -310,9 +310,10 @@ Public Class DetallesCompras
             Next
         Catch ex As Exception
             Dim str As String = ex.ToString
+            Throw
          End Try
-         ' Runs after the Try block, so the queue is emptied on both the normal and the exception
-         ' path.
+         ' Runs after the Try block, so the queue is emptied only on the normal path; an exception
+         ' leaves it as it was.
          _DetallesEliminados.Clear()
     End Sub
 
