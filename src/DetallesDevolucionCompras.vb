@@ -215,6 +215,7 @@ Public Class DetallesDevolucionCompras
             _Cantidad = .Cantidad
             _Descuento = .Descuento
             _TarifaIva = .Tarifaiva
+            _NumeroEntrada = .Numeroentrada
             _Ensamblado = .ENSAMBLADO
             _Anulado = .Anulado
             _NumeroPedido = .Numeropedido
@@ -239,6 +240,7 @@ Public Class DetallesDevolucionCompras
             .Cantidad = _Cantidad
             .Descuento = _Descuento
             .Tarifaiva = _TarifaIva
+            .Numeroentrada = _NumeroEntrada
             .ENSAMBLADO = _Ensamblado
             .Anulado = _Anulado
             .Numeropedido = _NumeroPedido
@@ -287,9 +289,10 @@ Public Class DetallesDevolucionCompras
             Next
         Catch ex As Exception
             Dim str As String = ex.ToString
+            Throw
         End Try
-        ' Runs after the Try block, so the queue is emptied on both the normal and the exception
-        ' path.
+        ' Runs after the Try block, so the queue is emptied only on the normal path; an exception
+        ' leaves it as it was.
         _DetallesEliminados.Clear()
     End Sub
 
