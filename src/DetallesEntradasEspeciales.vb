@@ -275,8 +275,9 @@ Public Class DetallesEntradasEspeciales
     ''' </summary>
     Public Sub Eliminar()
         Dim Entrada As String
-        ' Any exception stops the loop for the remaining ids and is discarded. The queue is still
-        ' cleared below, so those ids are dropped too.
+        Dim Hechos As Integer = 0
+        ' Any exception stops the loop and is passed on to the caller. Ids already deleted leave
+        ' the queue; the remaining ids stay queued.
         Try
             For Each Entrada In _DetallesEliminados
                 Dim DetallesEntradas As New TBLDETALLESENTRADASESPECIALES
@@ -303,9 +304,14 @@ Public Class DetallesEntradasEspeciales
                     .MarkAsDeleted()
                     .Save()
                 End With
+                Hechos += 1
             Next
         Catch ex As Exception
             Dim r As String = ex.ToString
+            For i As Integer = 1 To Hechos
+                _DetallesEliminados.Remove(1)
+            Next
+            Throw
         End Try
         _DetallesEliminados.Clear()
     End Sub
