@@ -407,6 +407,7 @@ Public Class DetallesFacturasR
         _Conexion = New System.Data.SqlClient.SqlConnection
         _Conexion.ConnectionString = _cadenaConexion
         _Conexion.Open()
+        Using _Conexion
 
         Dim sql As String = strSql
         Dim dataSet As New DataSet()
@@ -424,6 +425,7 @@ Public Class DetallesFacturasR
 
         ' The table name matches the one given to Fill; any other name would return Nothing.
         Return dataSet.Tables("TBLDETALLESFACTURAS")
+        End Using
     End Function
 
     ''' <summary>
