@@ -480,7 +480,13 @@ Public Class DetallesFacturasT
 	  ' The DataTable is named after NombreTabla so the next line can take it from the DataSet by
 	  ' that name. When no line matches, the result is an empty table that still has the table's
 	  ' columns.
+	  Try
 	  oDataAdapter.Fill(oDataSet,NombreTabla)
+	  Finally
+	  oDataAdapter.Dispose()
+	  oSqlCommand.Dispose()
+	  oSqlConnection.Dispose()
+	  End Try
 	  Return oDataSet.Tables(NombreTabla)
    End Function
    ''' <summary>
@@ -543,8 +549,8 @@ Public Class DetallesFacturasT
    Public Sub InsertarDetalle()
       Dim utr As New Transacciones()
       utr.IniciarNoConfirmado()
-      ' An exception from the save is caught here and ends in Cancelar without being rethrown, so
-      ' the caller sees no error.
+      ' An exception from the save is caught here, ends in Cancelar and is rethrown to the
+      ' caller.
       Try
       Dim mDetallesFacturasTmp As New TBLDETALLESFACTURASTMP()
       With mDetallesFacturasTmp
@@ -577,6 +583,7 @@ Public Class DetallesFacturasT
        utr.Confirmar()
       Catch ex As Exception
        utr.Cancelar()
+       Throw
       End Try
    End Sub
    Public Function CargarDetalles(ByVal Numero As String) As System.Data.DataTable
@@ -679,7 +686,8 @@ Public Class DetallesFacturasT
          End With
          utr.Confirmar()
       Catch ex As Exception
-          utr.Confirmar()
+          utr.Cancelar()
+          Throw
       End Try
    End Sub
    ''' <summary>
@@ -708,6 +716,7 @@ Public Class DetallesFacturasT
          utr.Confirmar()
       Catch ex As Exception
          utr.Cancelar()
+         Throw
       End Try
    End Sub
    Public Sub EliminarLinea(ByVal Numero As String,ByVal Referencia As String,ByVal Division As Integer)
@@ -733,6 +742,7 @@ Public Class DetallesFacturasT
       utr.Confirmar()
       Catch ex As Exception
          utr.Cancelar()
+         Throw
       End Try
    End Sub
 Public Sub EliminarLineaT(ByVal NombreTabla As String, ByVal Numero As String, ByVal Referencia As String,ByVal Division As Integer)
@@ -806,6 +816,7 @@ Public Sub EliminarTodos(ByVal Numero As String)
       utr.Confirmar()
    Catch ex As Exception
       utr.Cancelar()
+      Throw
    End Try
 End Sub
 
