@@ -317,6 +317,7 @@ Public Class DetallesFacturasTMP
         Catch ex As Exception
 
             Tran.Cancelar()
+            Throw
 
         End Try
 
@@ -452,7 +453,8 @@ Public Class DetallesFacturasTMP
             Tran.Confirmar()
 
         Catch ex As Exception
-            Tran.Confirmar()
+            Tran.Cancelar()
+            Throw
         End Try
 
     End Sub
@@ -496,6 +498,7 @@ Public Class DetallesFacturasTMP
         Catch ex As Exception
 
             Tran.Cancelar()
+            Throw
 
         End Try
 
@@ -535,6 +538,7 @@ Public Class DetallesFacturasTMP
 
         Catch ex As Exception
             Tran.Cancelar()
+            Throw
         End Try
 
     End Sub
@@ -569,6 +573,7 @@ Public Class DetallesFacturasTMP
         Catch ex As Exception
 
             Tran.Cancelar()
+            Throw
 
         End Try
 

@@ -56,6 +56,7 @@ Public Class FacturasTMPTests
             Assert.Equal(2D, Detalle.Cantidad)
             Detalle.Cantidad = 7
             Detalle.Modificar("R6A", "96200003", 2)
+            Assert.ThrowsAny(Of Exception)(Sub() Detalle.Modificar("R6A", "96200003", 9))
             Detalle.EliminarLinea("96200003", "R6A", 1)
             Detalle.CargarDetalle("R6B", "96200003", 1)
             Detalle.AgregarDetalleEliminar(Detalle.Id)
