@@ -184,6 +184,9 @@ Public Class DetallesNotasCreditoCxC
     ''' </summary>
     Public Sub Eliminar(ByVal Mes As String)
         Dim CXC As New CuentasxCobrar
+        Dim Transaccion As New Transacciones
+        Transaccion.Iniciar()
+        Try
         ' Items were added as Integer and are converted to String here, then back to Integer for
         ' CargarDetalle.
         For Each Id As String In _DetallesEliminados
@@ -206,8 +209,13 @@ Public Class DetallesNotasCreditoCxC
                 .Save()
             End With
         Next
-        ' Reached only if every Save succeeds. If one throws, the queue keeps Ids that were
-        ' already processed.
+        Transaccion.Confirmar()
+        Catch ex As Exception
+            Transaccion.Cancelar()
+            Throw
+        End Try
+        ' Reached only if every Save succeeds. If one throws, the work is rolled back and the
+        ' queue keeps every Id.
         _DetallesEliminados.Clear()
     End Sub
 End Class
