@@ -186,6 +186,9 @@ Public Class DetallesNotasCreditoCxP
     ''' </summary>
     Public Sub Eliminar(ByVal Mes As String, ByVal Nit As String)
         Dim CXP As New CuentasxPagar
+        Dim Transaccion As New Transacciones
+        Transaccion.Iniciar()
+        Try
         For Each Id As String In _DetallesEliminados
             Dim DNCXP As New TBLDETALLESNOTASCREDITOCXP
             ' The line must be read before it is deleted, because Factura, Valor and Naturaleza
@@ -203,16 +206,21 @@ Public Class DetallesNotasCreditoCxP
                 CXP.ModificarEncabezado(Factura, Mes, Nit)
             End If
             
-            ' The header is saved before the line is deleted, so a failed delete leaves Debitos
-            ' already changed.
+            ' The header is saved before the line is deleted, in the same transaction, so a
+            ' failed delete rolls back the Debitos change.
             With DNCXP
                 .LoadByPrimaryKey(CInt(Id))
                 .MarkAsDeleted()
                 .Save()
             End With
         Next
-        ' Reached only if every Save succeeds. If one throws, the queue keeps Ids that were
-        ' already processed.
+        Transaccion.Confirmar()
+        Catch ex As Exception
+            Transaccion.Cancelar()
+            Throw
+        End Try
+        ' Reached only if every Save succeeds. If one throws, the queue keeps its Ids and their
+        ' changes are rolled back.
         _DetallesEliminados.Clear()
     End Sub
 End Class
