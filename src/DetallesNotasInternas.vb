@@ -161,7 +161,7 @@ Public Class DetallesNotasInternas
         End With
     End Function
     ''' <summary>
-    ''' Only these fields are loaded. Ccostos, Nit and Valor keep whatever values they held before.
+    ''' Only these fields are loaded. Valor keeps whatever value it held before.
     ''' </summary>
     Public Sub CargarDetalle(ByVal Id As Integer)
         Dim Detalles As New CapaDatos.TBLMOVIMIENTOSCONTABLES
@@ -169,6 +169,8 @@ Public Class DetallesNotasInternas
             .LoadByPrimaryKey(Id)
             _Id = .Id
             _Numero = .Numero
+            _Ccostos = .Ccostos
+            _Nit = .NIT
             _Debitos = .Debito
             _Creditos = .Credito
             _Descripcion = .Descripcion
