@@ -154,6 +154,8 @@ Public Class DetallesPGastos
             .LoadByPrimaryKey(Id)
             _Id = .Id
             _Numero = .Numero
+            _Ccostos = .Ccostos
+            _Nit = .NIT
             _Valor = .Valor
             _Descripcion = .Descripcion
             _CuentaContable = .Cuentacontable
@@ -194,8 +196,6 @@ Public Class DetallesPGastos
             For Each sTarea In Me.DetallesEliminados
 
                 With New CapaDatos.TBLPGASTOS2
-
-                    CargarDetalle(CInt(sTarea))
 
                     .LoadByPrimaryKey(CInt(sTarea))
                     .MarkAsDeleted()

@@ -31,13 +31,14 @@ Public Class PGastosTests
         Assert.Equal(2, Gasto.ListarPorNumero("PG8").Rows.Count)
         Assert.Equal(2, Gasto.ListarTodos().Select("Nit = 'NIT75'").Length)
 
-        Dim Detalle As New DetallesPGastos With {.Ccostos = "CC8", .Nit = "NIT75"}
+        Dim Detalle As New DetallesPGastos
         Dim Lineas As DataTable = Detalle.CargarDetalles("PG81")
         Assert.Equal(2, Lineas.Rows.Count)
         Detalle.CargarDetalle(Lineas.Rows(0)("Id"))
         Detalle.Descripcion = "Aseo oficinas"
         Detalle.Modificar(Detalle.Id)
         Assert.Equal("Aseo oficinas", Detalle.CargarDetalles("PG81").Rows(0)("Descripcion"))
+        Assert.Equal("CC8", Detalle.CargarDetalles("PG81").Rows(0)("Ccostos"))
         Detalle.AgregarDetalleEliminar(Lineas.Rows(1)("Id"))
         Detalle.Eliminar("03")
         Assert.Equal(1, Detalle.CargarDetalles("PG81").Rows.Count)
