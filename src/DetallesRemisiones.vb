@@ -347,6 +347,8 @@ Public Class DetallesRemisiones
         ' One instance is shared by every line in the loop. The saldo lookup uses a fresh
         ' instance per line.
         Dim _NegocioMovimiento As New Movimientos
+        _Transaccion.Iniciar()
+        Try
         For Each Id In _DetallesEliminados
             Dim _NegocioMovimientoModifica As New Movimientos
             Dim _Insertar As New HistorialMovimientos
@@ -401,6 +403,11 @@ Public Class DetallesRemisiones
                 .Save()
             End With
         Next
+        _Transaccion.Confirmar()
+        Catch ex As Exception
+            _Transaccion.Cancelar()
+            Throw
+        End Try
         ' Reached only if every line succeeded. An exception leaves the whole queue in place.
         _DetallesEliminados.Clear()
     End Sub
