@@ -246,6 +246,7 @@ Public Class DetallesSalidasEspeciales
     ''' </summary>
     Public Sub Eliminar()
         Dim Id As String
+        Dim Procesados As Integer = 0
         Try
             For Each Id In _DetallesEliminados
                 Dim _Detalle As New CapaDatos.TBLDETALLESSALIDASESPECIALES
@@ -267,11 +268,17 @@ Public Class DetallesSalidasEspeciales
                     .MarkAsDeleted()
                     .Save()
                 End With
+                Procesados += 1
             Next
         Catch ex As Exception
             Dim erro As String = ex.ToString
+            For i As Integer = 1 To Procesados
+                _DetallesEliminados.Remove(1)
+            Next
+            Throw
         End Try
-        ' Runs even after an exception, so unprocessed ids are dropped from the queue.
+        ' Runs only when every queued id was processed; after an exception the unprocessed ids
+        ' stay queued.
         _DetallesEliminados.Clear()
     End Sub
 
