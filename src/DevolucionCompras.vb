@@ -307,6 +307,7 @@ Public Class DevolucionCompras
         Dim mMovimientosKardex As New Movimientos
         ' The body runs before the first MoveNext, so the first loaded detail row is handled on
         ' the first pass and each later row after MoveNext returns True.
+        If mDetalleDev.RowCount > 0 Then
         Do
             Dim mMovimientosK As New Movimientos
             Dim mHistorialMovimientos As New HistorialMovimientos
@@ -326,8 +327,8 @@ Public Class DevolucionCompras
                 Else
                     .SaldoInicial = 0
                 End If
-                .Suma = 0
-                .Resta = mDetalleDev.Cantidad
+                .Suma = mDetalleDev.Cantidad
+                .Resta = 0
                 .SaldoFinal = .SaldoInicial + mDetalleDev.Cantidad
                 .Insertar()
             End With
@@ -340,6 +341,7 @@ Public Class DevolucionCompras
                 mMovimientosKardex.Modificar(mEncabezadoDev.Bodega, mEncabezadoDev.Mes, mDetalleDev.Ccostos, mDetalleDev.Referencia)
             End If
         Loop While mDetalleDev.MoveNext()
+        End If
         With mEncabezadoDev
             ' The header is reloaded by key after the loop, so only Anulado is changed on the
             ' saved row.

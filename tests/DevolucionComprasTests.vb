@@ -63,8 +63,8 @@ Public Class DevolucionComprasTests
         Assert.Equal(-1D, ComprasTests.ComprasKardex("BD8", "RD84"))
         Dim Filas As DataTable = ComprasTests.Historial("8303")
         Assert.Equal(2, Filas.Rows.Count)
-        Assert.Equal(New Object() {40D, 5D, 45D}, New Object() {Filas.Rows(0)("SaldoInicial"), Filas.Rows(0)("Resta"), Filas.Rows(0)("SaldoFinal")})
-        Assert.Equal(New Object() {0D, 2D, 2D}, New Object() {Filas.Rows(1)("SaldoInicial"), Filas.Rows(1)("Resta"), Filas.Rows(1)("SaldoFinal")})
+        Assert.Equal(New Object() {40D, 5D, 45D}, New Object() {Filas.Rows(0)("SaldoInicial"), Filas.Rows(0)("Suma"), Filas.Rows(0)("SaldoFinal")})
+        Assert.Equal(New Object() {0D, 2D, 2D}, New Object() {Filas.Rows(1)("SaldoInicial"), Filas.Rows(1)("Suma"), Filas.Rows(1)("SaldoFinal")})
         Dim Devolucion As New DevolucionCompras
         Devolucion.CargarEncabezado("8303")
         Assert.True(Devolucion.Anulado)
