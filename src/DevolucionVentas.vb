@@ -301,8 +301,9 @@ Public Class DevolucionVentas
             .Query.Load()
         End With
         Mov = New Movimientos
-        ' Do...Loop While runs the body before MoveNext is tested, so the first detail row is
-        ' processed without a check. A return is expected to have at least one detail line.
+        ' Do...Loop While runs the body before MoveNext is tested, so it is entered only when the
+        ' return has a detail line.
+        If Detalle.RowCount > 0 Then
         Do
             ' A fresh Movimientos is used only for the existence test behind the opening balance.
             ' Mov, created once above, is the one whose totals are changed.
@@ -326,8 +327,8 @@ Public Class DevolucionVentas
                 Else
                     .SaldoInicial = 0
                 End If
-                .Suma = Detalle.Cantidad
-                .Resta = 0
+                .Suma = 0
+                .Resta = Detalle.Cantidad
                 ' Opening 20 with a line quantity of 5 gives a final balance of 15. With no
                 ' movement row the opening is 0, so the final balance is -5.
                 .SaldoFinal = .SaldoInicial - Detalle.Cantidad
@@ -341,6 +342,7 @@ Public Class DevolucionVentas
                 Mov.Modificar(Dev.Bodega, Dev.Mes, Detalle.Ccostos, Detalle.Referencia)
             End If
         Loop While Detalle.MoveNext
+        End If
         ' Removes the receivable linked to this return for the given month.
         Cx.Eliminar(Referencia, Mes)
         'Anulamos el dorumento

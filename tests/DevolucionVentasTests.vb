@@ -46,7 +46,7 @@ Public Class DevolucionVentasTests
             Devolucion.Eliminar("96800003", "LUIS")
 
             Assert.Equal(6D, Ventas.Vendidas("R6A"))
-            Assert.Equal({"R6A 9 4 6 2 0 4", "R6B 9 4 0 1 0 -1"}, Ventas.HistorialVenta("96800003"))
+            Assert.Equal({"R6A 9 4 6 0 2 4", "R6B 9 4 0 0 1 -1"}, Ventas.HistorialVenta("96800003"))
             Assert.False(New CuentasxCobrar().ValidarExistencia("96800003", "203006"))
             Dim Cargada As New DevolucionVentas
             Cargada.CargarEncabezado("96800003")
