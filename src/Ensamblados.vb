@@ -241,6 +241,9 @@ Public Class Ensamblados
             .Where.Referencia.Operator = WhereParameter.Operand.Like
             .Query.AddOrderBy("referencia", WhereParameter.Dir.ASC)
             .Query.Load()
+            If .RowCount = 0 Then
+                Return False
+            End If
 
             _Numero = .Numero
             _Referencia = .Referencia
