@@ -289,6 +289,8 @@ Public Class EntradasEspeciales
 
         Encabezado.LoadByPrimaryKey(Numero)
 
+        If Encabezado.ANULADO Then Exit Sub
+
         With Detalle
             .Where.NUMERO.Value = Numero
             .Query.AddOrderBy("id", MyGeneration.dOOdads.WhereParameter.Dir.ASC)
@@ -297,6 +299,7 @@ Public Class EntradasEspeciales
 
         Dim TotalSumado As New Movimientos
 
+        If Detalle.RowCount > 0 Then
         Do
             Dim Ex As New Movimientos
             Dim MovEx As New HistorialMovimientos
@@ -347,6 +350,7 @@ Public Class EntradasEspeciales
 
 
         Loop While Detalle.MoveNext
+        End If
 
         ' The header and detail rows stay in the table with only ANULADO changed.
         ' ValidarExistencia still returns True for a voided number.

@@ -64,6 +64,10 @@ Public Class EntradasEspecialesTests
         Anulada.CargarEncabezado(Numero)
         Assert.True(Anulada.Anulado)
         Assert.Equal(2, New DetallesEntradasEspeciales().CargarDetalles(Numero).Rows.Count)
+
+        Call New EntradasEspeciales().Eliminar(Numero, "luis")
+        Assert.Equal(18D, Existencias("EE", "209102", "EE3").EntradasEspeciales)
+        Assert.Equal(2, Historial(Numero, 8).Rows.Count)
     End Sub
 
     <Fact>
