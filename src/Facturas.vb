@@ -639,6 +639,7 @@ Public Class Facturas
         Dim objMovimientos As Movimientos
         Dim objHistorialMovimientos As HistorialMovimientos
 
+        If objDetalleFacturas.RowCount > 0 Then
         Do
             objMovimientos = New Movimientos
             objHistorialMovimientos = New HistorialMovimientos
@@ -673,6 +674,7 @@ Public Class Facturas
                 obj.Modificar(objFacturas.BODEGA, objFacturas.MES, objDetalleFacturas.CCOSTOS, objDetalleFacturas.REFERENCIA)
             End If
         Loop While objDetalleFacturas.MoveNext()
+        End If
 
         ' The receivable is removed after all stock changes and before the header is flagged.
         objcuentasxcobrar.Eliminar(Referencia, Mes)
@@ -753,9 +755,9 @@ Public Class Facturas
             If TerminalNueva = "" Then
                 .Where.NIT.Value = Numero
                 .Where.NIT.Operator = WhereParameter.Operand.Equal
-            ElseIf Terminal = "SINTERMINAL" Then
-
-
+            ElseIf TerminalNueva = "SINTERMINAL" Then
+                .Where.NIT.Value = Numero
+                .Where.NIT.Operator = WhereParameter.Operand.Equal
             Else
                 objTerminales.Cargar(TerminalNueva)
                 .Where.NIT.Value = Numero
@@ -851,18 +853,19 @@ Public Class Facturas
 
     ''' <summary>
     ''' Creates one receivable in its own month for every invoice row, with no filtering. Each
-    ''' receivable is marked not annulled and has zone "001".
+    ''' receivable keeps the invoice's annulled mark and has zone "001".
     ''' </summary>
     Public Sub OrganizarCartera()
         Dim objFacturas As New TBLFACTURAS
         Dim objCuentas As New CuentasxCobrar
         objFacturas.LoadAll()
+        If objFacturas.RowCount = 0 Then Exit Sub
         Do
             With objCuentas
                 .Numero = objFacturas.NUMERO
                 .Zona = "001"
                 .Mes = objFacturas.MES
-                .Anulado = False
+                .Anulado = objFacturas.ANULADO
                 .Nit = objFacturas.NIT
                 .Fecha = objFacturas.FECHA
                 .Vencimiento = objFacturas.VENCIMIENTO
@@ -1050,9 +1053,9 @@ Public Class Facturas
                         ' Saldo_inicial = 1 marks a row that was itself carried in from an earlier
                         ' month. Its balance starts from Saldo_ini_mes, not from Valor.
                         If .Saldo_inicial = 1 Then    'Si viene de saldos Iniciales
-                            ' A carried row whose credits equal its opening balance is treated as
-                            ' paid and is not copied forward.
-                            If .Saldo_ini_mes = .Creditos Then      'Se encontraba cancelado al mes anterior
+                            ' A carried row whose credits equal its opening balance plus debits is
+                            ' treated as paid and is not copied forward.
+                            If .Saldo_ini_mes + .Debitos = .Creditos Then      'Se encontraba cancelado al mes anterior
                             Else                     'No se encontraba cancelado y se organizan
                                 ' NuevoMes is the next year followed by a two-digit month. For
                                 ' example, 2011 and 6 give "201106", because the "00" format keeps
@@ -1088,8 +1091,8 @@ Public Class Facturas
                             End If
                         Else                          'Si la factura se generó en el mes
                             ' An invoice issued in this month counts as paid when its credits
-                            ' equal its Valor. Only unpaid ones are copied forward.
-                            If .Valor = .Creditos Then
+                            ' equal its Valor plus debits. Only unpaid ones are copied forward.
+                            If .Valor + .Debitos = .Creditos Then
                             Else                     'Se organizan Facturas si no han sido canceladas
                                 NuevoMes = añoSiguiente.ToString & Format(mesSiguiente, "00").ToString
                                 With objCuentasxcobrar

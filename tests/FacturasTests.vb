@@ -32,6 +32,7 @@ Public Class FacturasTests
 
             Assert.Equal(96100002, Factura.UltimaInsertada())
             Assert.Equal(2, Factura.ListarPorNit("N61", "").Rows.Count)
+            Assert.Equal(2, Factura.ListarPorNit("N61", "SINTERMINAL").Rows.Count)
             Assert.Equal("96100001", Factura.ListarPorNit("N61", "T6").Rows.Cast(Of DataRow).Single()("NUMERO"))
             Assert.Equal("96100001", Factura.ListarTodos("T6", "203006").Rows.Cast(Of DataRow).Single()("NUMERO"))
             Assert.Equal(Factura.ListarTodos("", "").Rows.Count, Factura.ListarTodos("SINTERMINAL", "").Rows.Count)
