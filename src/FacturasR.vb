@@ -1148,9 +1148,10 @@ Public Class FacturasR
 
         'Traigo todas las facturas
         Entidad.LoadAll()
+        If Entidad.RowCount = 0 Then Exit Sub
 
-        ' The body runs once before the first MoveNext test, so an empty invoice table still
-        ' enters it once.
+        ' The body runs once before the first MoveNext test, so it is entered only when the
+        ' invoice table holds a row.
         Do
 
             ' One CuentasxCobrar instance serves the whole loop. Every field set here is
@@ -1159,8 +1160,8 @@ Public Class FacturasR
             CtasXCobrar.Numero = Entidad.NUMERO
             CtasXCobrar.Zona = "001"
             CtasXCobrar.Mes = Entidad.MES
-            ' Every row is written as not voided, whatever ANULADO holds on the invoice.
-            CtasXCobrar.Anulado = False
+            ' Every row keeps the invoice's ANULADO, so a voided invoice stays voided.
+            CtasXCobrar.Anulado = Entidad.ANULADO
             CtasXCobrar.Nit = Entidad.NIT
             CtasXCobrar.Fecha = Entidad.FECHA
             CtasXCobrar.Vencimiento = Entidad.VENCIMIENTO
@@ -1332,10 +1333,9 @@ Public Class FacturasR
                             Cartera.Vencimiento = Entidad.Vencimiento
                             Cartera.Vendedor = Entidad.Vendedor
                             Cartera.Valor = 0
-                            ' The next month opens with Saldo_ini_mes as it stands. Creditos are
-                            ' not subtracted. With Saldo_ini_mes 500 and Creditos 200, the new row
-                            ' opens at 500, not 300.
-                            Cartera.SaldoInicioMes = Entidad.Saldo_ini_mes
+                            ' The next month opens with Saldo_ini_mes less Creditos. With
+                            ' Saldo_ini_mes 500 and Creditos 200, the new row opens at 300.
+                            Cartera.SaldoInicioMes = Entidad.Saldo_ini_mes - Entidad.Creditos
                             Cartera.Creditos = 0
                             Cartera.Debitos = 0
                             ' Marking the new row with SaldoInicial = 1 makes the next close test
@@ -1363,9 +1363,9 @@ Public Class FacturasR
                             Cartera.Vencimiento = Entidad.Vencimiento
                             Cartera.Vendedor = Entidad.Vendedor
                             Cartera.Valor = 0
-                            ' As above, Valor is carried whole. With Valor 800 and Creditos 300,
-                            ' the next month opens at 800.
-                            Cartera.SaldoInicioMes = Entidad.Valor
+                            ' As above, Valor less Creditos is carried. With Valor 800 and
+                            ' Creditos 300, the next month opens at 500.
+                            Cartera.SaldoInicioMes = Entidad.Valor - Entidad.Creditos
                             Cartera.Creditos = 0
                             Cartera.Debitos = 0
                             Cartera.SaldoInicial = 1
