@@ -1224,9 +1224,10 @@ Public Class FacturasT
             tran.Confirmar()
 
         Catch ex As Exception
-            ' The exception is swallowed after Cancelar. The caller gets no error and cannot tell
-            ' a failed insert from a successful one.
+            ' The exception is rethrown after Cancelar, so the caller sees a failed insert as an
+            ' error.
             tran.Cancelar()
+            Throw
         End Try
     End Sub
 
@@ -1357,9 +1358,10 @@ Public Class FacturasT
             tran.Confirmar()
 
         Catch ex As Exception
-            ' As in InsertarEncabezado, the exception is swallowed after Cancelar, so a failed
-            ' update returns normally.
+            ' As in InsertarEncabezado, the exception is rethrown after Cancelar, so a failed
+            ' update reaches the caller.
             tran.Cancelar()
+            Throw
         End Try
     End Sub
 
@@ -1489,8 +1491,9 @@ Public Class FacturasT
             tran.Confirmar()
 
         Catch ex As Exception
-            ' The exception is swallowed after Cancelar, so a failed update returns normally.
+            ' The exception is rethrown after Cancelar, so a failed update reaches the caller.
             tran.Cancelar()
+            Throw
         End Try
     End Sub
 
@@ -1521,8 +1524,9 @@ Public Class FacturasT
 
         Catch ex As Exception
 
-            ' The exception is swallowed after Cancelar, so a failed delete returns normally.
+            ' The exception is rethrown after Cancelar, so a failed delete reaches the caller.
             tran.Cancelar()
+            Throw
 
         End Try
 
@@ -1911,6 +1915,7 @@ Public Class FacturasT
         Dim cartera As New CapaNegocio.CuentasxCobrar
 
         facturas.LoadAll()
+        If facturas.RowCount = 0 Then Exit Sub
         ' Do...Loop While tests MoveNext only after the body. The first loaded row is therefore
         ' handled before any move, and the body always runs once. LoadAll must have returned at
         ' least one row for that first pass to read a real invoice.
@@ -1919,8 +1924,8 @@ Public Class FacturasT
             ' Zone is always "001" here, whatever the invoice's ZONA.
             cartera.Zona = "001"
             cartera.Mes = facturas.MES
-            ' Anulado is always written as False, so voided invoices are copied like any other.
-            cartera.Anulado = False
+            ' Anulado is copied from the invoice, so a voided invoice stays marked as voided.
+            cartera.Anulado = facturas.ANULADO
             cartera.Nit = facturas.NIT
             cartera.Fecha = facturas.FECHA
             cartera.Vencimiento = facturas.VENCIMIENTO
@@ -2088,8 +2093,8 @@ Public Class FacturasT
                         ' A carried row whose credits equal its opening balance is settled and is
                         ' not carried again. For example, Saldo_ini_mes 500000 with Creditos
                         ' 500000 writes nothing. With Creditos 200000, a row for the next month is
-                        ' written with SaldoInicioMes 500000. Creditos is only compared here,
-                        ' never subtracted. The test is strict equality, so Creditos 600000 also
+                        ' written with SaldoInicioMes 300000, the opening balance less Creditos.
+                        ' The test is strict equality, so Creditos 600000 also
                         ' counts as unsettled and is carried.
                         If factura.Saldo_ini_mes = factura.Creditos Then
                             ''No hace nada
@@ -2105,7 +2110,7 @@ Public Class FacturasT
                             cuenta.Vencimiento = factura.Vencimiento
                             cuenta.Vendedor = factura.Vendedor
                             cuenta.Valor = 0
-                            cuenta.SaldoInicioMes = factura.Saldo_ini_mes
+                            cuenta.SaldoInicioMes = factura.Saldo_ini_mes - factura.Creditos
                             cuenta.Creditos = 0
                             cuenta.Debitos = 0
                             cuenta.SaldoInicial = 1
@@ -2117,7 +2122,7 @@ Public Class FacturasT
                     Else
                         ' This is the same test for a row that started in this month. Valor 119000
                         ' with Creditos 119000 is skipped. Any other pair is carried with
-                        ' SaldoInicioMes = Valor.
+                        ' SaldoInicioMes = Valor - Creditos.
                         If factura.Valor = factura.Creditos Then
                             ''No hace Nada
                         Else
@@ -2130,7 +2135,7 @@ Public Class FacturasT
                             cuenta.Vencimiento = factura.Vencimiento
                             cuenta.Vendedor = factura.Vendedor
                             cuenta.Valor = 0
-                            cuenta.SaldoInicioMes = factura.Valor
+                            cuenta.SaldoInicioMes = factura.Valor - factura.Creditos
                             cuenta.Creditos = 0
                             cuenta.Debitos = 0
                             cuenta.SaldoInicial = 1
