@@ -329,6 +329,7 @@ Public Class OrdenesCompras
             Me._Valor = .Valor
             Me._Descuento = .Descuento
             Me._Iva = .Iva
+            Me._TasaCambio = .TASACAMBIO
             Me._FechaCreacion = .FECHACREACION
             Me._ClaveUsuario = .CLAVEUSUARIO
             Me._Bodega = .BODEGA
