@@ -20,6 +20,7 @@ Public Class Procesos
     Private comando As New SqlCommand
     Private adaptador As New SqlDataAdapter
     Private dset As DataSet
+    Private bdCreada As Boolean
 
 #Region "Eventos Publicos"
     Public Delegate Sub ActualizarHandler(ByVal index As Integer)
@@ -337,10 +338,11 @@ Public Class Procesos
 
     ''' <summary>
     ''' The existing database is dropped before it is created, so running this for a code that
-    ''' already has a database empties it. Errors are shown in a message box and not rethrown, so
-    ''' the caller goes on either way.
+    ''' already has a database empties it. Errors are shown in a message box and not rethrown, and
+    ''' Iniciar stops when the database was not created.
     ''' </summary>
     Public Sub CrearBD(ByVal Ruta As String, ByVal BD As String)
+        bdCreada = False
         If Not (File.Exists(Ruta) = True) Then
             MsgBox("File does not exist.")
         Else
@@ -357,8 +359,11 @@ Public Class Procesos
                 comando = New SqlCommand("IF EXISTS (SELECT * FROM master..sysdatabases WHERE Name = @nombre)" & vbNewLine & "DROP DATABASE " & nombreSeguro & vbNewLine & "CREATE DATABASE " & nombreSeguro, conexion)
                 comando.Parameters.AddWithValue("@nombre", BD)
                 comando.ExecuteNonQuery()
+                bdCreada = True
             Catch e As Exception
                 MsgBox(String.Format("Exeception occured: {0}", e.Message))
+            Finally
+                If conexion IsNot Nothing Then conexion.Close()
             End Try
 
 
@@ -382,6 +387,7 @@ Public Class Procesos
 
         ' Each company gets its own database named GM plus its code, e.g. code 001 gives GM001.
         CrearBD(AppDomain.CurrentDomain.BaseDirectory + "db.sql", "GM" & Me.Codigo)
+        If Not bdCreada Then Return
         Dim LConn As String = ArmarCadena("GM" & Me.Codigo)
         Conn = New SqlConnection(LConn)
 
@@ -389,6 +395,7 @@ Public Class Procesos
         Dim FileStream1 As New FileStream(System.AppDomain.CurrentDomain.BaseDirectory + "db.sql", FileMode.Open, FileAccess.Read, FileShare.Read)
         Dim Archivo As New StreamReader(FileStream1)
         Dim Leer As String = Archivo.ReadToEnd
+        Archivo.Close()
         ' GO is a batch separator understood by client tools, not by the server, so the script is
         ' cut at every line that begins with GO and each piece is sent alone. The separator text
         ' is dropped, e.g. "A", newline, "GO", newline, "B" yields two pieces, "A" plus newline
@@ -425,6 +432,7 @@ Public Class Procesos
                     Catch sqlex As SqlException
                         myTrans.Rollback()
                         MsgBox(sqlex.ToString())
+                        Return
                     End Try
                 End If
                 RaiseEvent ActualizarInfo(i)
@@ -446,7 +454,8 @@ Public Class Procesos
             cmdCreate.ExecuteNonQuery()
             myTrans.Commit()
         Catch sql As SqlException
-            Throw sql
+            MsgBox(sql.ToString())
+            Return
         Finally
             ' Runs on success and on failure, so the connection to the new database never stays
             ' open.
@@ -454,7 +463,7 @@ Public Class Procesos
         End Try
 
 
-        thr.Abort()
+        RaiseEvent Finalizado()
 
     End Sub
 #End Region

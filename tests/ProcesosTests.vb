@@ -38,6 +38,8 @@ Public Class ProcesosTests
         Dim Total As Integer = -1, Ultimo As Integer = -1
         AddHandler Proceso.ProcesoIniciado, Sub(n) Total = n
         AddHandler Proceso.ActualizarInfo, Sub(i) Ultimo = i
+        Dim Terminado As New ManualResetEvent(False)
+        AddHandler Proceso.Finalizado, Sub() Terminado.Set()
         Dim Cadena As String = Proceso.ArmarCadena("GM77")
         Dim Control As New ControlMes
         Using Cajas As New Dialogos
@@ -50,6 +52,7 @@ Public Class ProcesosTests
                 Catch ex As SqlException
                 End Try
             Loop Until Control.Mes IsNot Nothing OrElse Now > Limite
+            Assert.True(Terminado.WaitOne(10000))
             Assert.Equal(0, Cajas.Cerrados)
         End Using
 
