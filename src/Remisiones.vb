@@ -243,6 +243,7 @@ Public Class RecibosCaja
         End With
         ' Do...Loop While runs the body for the current row before MoveNext is tested. MoveNext
         ' returns False after the last row.
+        If objDetalles.RowCount > 0 Then
         Do
             objCxC.CargarEncabezado(objDetalles.Factura, Mes)
             ' Example: an invoice with Creditos 500 and a 200 line on this receipt is left with
@@ -250,6 +251,7 @@ Public Class RecibosCaja
             objCxC.Creditos = objCxC.Creditos - objDetalles.Valor
             objCxC.ModificarEncabezado(objDetalles.Factura, Mes)
         Loop While objDetalles.MoveNext()
+        End If
 
         ' The header is flagged only after every line has been reversed. If a line throws
         ' part-way, Anulado stays unset, but the earlier lines have already been saved.
@@ -610,6 +612,7 @@ Public Class Remisiones
         Dim objMovimientosOld As Movimientos
         Dim objHistorialMovimientos As HistorialMovimientos
 
+        If objDetalles.RowCount > 0 Then
         Do
             ' A fresh instance for each line, used only to test whether a stock row exists before
             ' the opening balance is read.
@@ -649,6 +652,7 @@ Public Class Remisiones
                 objMovimientosNew.Modificar(objDocumentos.Bodega, objDocumentos.Mes, objDetalles.Ccostos, objDetalles.Referencia)
             End If
         Loop While objDetalles.MoveNext()
+        End If
 
         With objDocumentos
             ' Reloaded by key before the flag is set and the row saved. The header is flagged only
