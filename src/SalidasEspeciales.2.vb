@@ -302,6 +302,7 @@ Public Class SalidasEspeciales
         Dim Movimiento As Movimientos
         Dim ObjHistorial As HistorialMovimientos
 
+        If ObjDetalle.RowCount > 0 Then
         Do
             Movimiento = New Movimientos
             ObjHistorial = New HistorialMovimientos
@@ -332,6 +333,7 @@ Public Class SalidasEspeciales
             End If
 
         Loop While ObjDetalle.MoveNext
+        End If
 
         ' Anulando el Documento
         With Objeto
