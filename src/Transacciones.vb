@@ -17,7 +17,7 @@ Public Class Transacciones
     Sub IniciarNoConfirmado()
         ' IsolationLevel is shared and is set before BeginTransaction. The value stays after
         ' this call.
-        TransactionMgr.IsolationLevel = IsolationLevel.Serializable
+        TransactionMgr.IsolationLevel = IsolationLevel.ReadUncommitted
         tx = TransactionMgr.ThreadTransactionMgr()
         tx.BeginTransaction()
 
