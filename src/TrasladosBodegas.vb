@@ -264,6 +264,7 @@ Public Class TrasladosBodegas
             Dim MovimientosB As New Movimientos
             ' The body handles the current detail row before MoveNext is tested. Each pass
             ' reverses exactly one line.
+            If .RowCount > 0 Then
             Do
                 'INVENTARIO INICIAL
                 Dim Actualizarinventario As New Movimientos
@@ -330,14 +331,15 @@ Public Class TrasladosBodegas
                 End With
 
                 'ACTUALIZAR KARDEX
-                If MovimientosB.ValidarExistencia(TBLTRASLADOSBODEGAS.Bodegahacia, TBLTRASLADOSBODEGAS.Mes, TBLDETALLESTRASLADOSBODEGAS.Ccostos, TBLDETALLESTRASLADOSBODEGAS.Referencia) = True Then
+                If MovimientosB.ValidarExistencia(TBLTRASLADOSBODEGAS.Bodegahacia, TBLTRASLADOSBODEGAS.Mes, TBLDETALLESTRASLADOSBODEGAS.CcostosDesde, TBLDETALLESTRASLADOSBODEGAS.Referencia) = True Then
                     ' Runs only when the destination movement row exists. Its EntradasEspeciales
                     ' total drops by the line quantity.
                     MovimientosB.EntradasEspeciales = MovimientosB.EntradasEspeciales - (TBLDETALLESTRASLADOSBODEGAS.Cantidad)
-                    MovimientosB.Modificar(TBLTRASLADOSBODEGAS.Bodegahacia, TBLTRASLADOSBODEGAS.Mes, TBLDETALLESTRASLADOSBODEGAS.Ccostos, TBLDETALLESTRASLADOSBODEGAS.Referencia)
+                    MovimientosB.Modificar(TBLTRASLADOSBODEGAS.Bodegahacia, TBLTRASLADOSBODEGAS.Mes, TBLDETALLESTRASLADOSBODEGAS.CcostosDesde, TBLDETALLESTRASLADOSBODEGAS.Referencia)
                 End If
 
             Loop While (.MoveNext())
+            End If
         End With
 
         With TBLTRASLADOSBODEGAS
