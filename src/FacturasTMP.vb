@@ -922,11 +922,12 @@ Public Class FacturasTMP
         Dim CuentasxCobrar As New CuentasxCobrar
 
         Facturas.LoadAll()
+        If Facturas.RowCount = 0 Then Exit Sub
         Do
             CuentasxCobrar.Numero = Facturas.NUMERO
             CuentasxCobrar.Zona = "001"
             CuentasxCobrar.Mes = Facturas.MES
-            CuentasxCobrar.Anulado = False
+            CuentasxCobrar.Anulado = Facturas.ANULADO
             CuentasxCobrar.Nit = Facturas.NIT
             CuentasxCobrar.Fecha = Facturas.FECHA
             CuentasxCobrar.Vencimiento = Facturas.VENCIMIENTO
@@ -1098,10 +1099,10 @@ Public Class FacturasTMP
                             CuentasxCobrar.Vencimiento = _CuentasxCobrar.Vencimiento
                             CuentasxCobrar.Vendedor = _CuentasxCobrar.Vendedor
                             CuentasxCobrar.Valor = 0
-                            ' The carried amount is the whole opening balance, not reduced by
-                            ' Creditos. For example, Saldo_ini_mes 500 with Creditos 200 writes
-                            ' SaldoInicioMes 500 in 201112.
-                            CuentasxCobrar.SaldoInicioMes = _CuentasxCobrar.Saldo_ini_mes
+                            ' The carried amount is the opening balance less Creditos. For
+                            ' example, Saldo_ini_mes 500 with Creditos 200 writes SaldoInicioMes
+                            ' 300 in 201112.
+                            CuentasxCobrar.SaldoInicioMes = _CuentasxCobrar.Saldo_ini_mes - _CuentasxCobrar.Creditos
                             CuentasxCobrar.Creditos = 0
                             CuentasxCobrar.Debitos = 0
                             CuentasxCobrar.SaldoInicial = 1
@@ -1133,9 +1134,9 @@ Public Class FacturasTMP
                             CuentasxCobrar.Vendedor = _CuentasxCobrar.Vendedor
                             CuentasxCobrar.Valor = 0
                             ' This reads Valor from the 201111 row being scanned, not the 0 just
-                            ' assigned to the outgoing object. For example, Valor 1190 becomes
-                            ' SaldoInicioMes 1190 in 201112.
-                            CuentasxCobrar.SaldoInicioMes = _CuentasxCobrar.Valor
+                            ' assigned to the outgoing object. For example, Valor 1190 with
+                            ' Creditos 190 becomes SaldoInicioMes 1000 in 201112.
+                            CuentasxCobrar.SaldoInicioMes = _CuentasxCobrar.Valor - _CuentasxCobrar.Creditos
                             CuentasxCobrar.Creditos = 0
                             CuentasxCobrar.Debitos = 0
                             CuentasxCobrar.SaldoInicial = 1

@@ -235,8 +235,8 @@ Friend Module Ventas
 
     ''' <summary>
     ''' Runs one of the fixed closes of November 2011 over four receivables of 201111: an invoice of the
-    ''' month and a carried balance with something left to pay go into 201112 as opening balances, the
-    ''' invoice at its value and the balance at its opening amount; the two paid ones stay behind.
+    ''' month and a carried balance with something left to pay go into 201112 as opening balances, each
+    ''' at what is left after its credits; the two paid ones stay behind.
     ''' </summary>
     Friend Sub ComprobarCierre(ByVal Cerrar As Action)
         Dim Numeros() As String = {"96311", "96312", "96313", "96314"}
@@ -255,7 +255,7 @@ Friend Module Ventas
                 Cerrar()
                 Assert.Equal(1, Dialogo.Cerrados)
             End Using
-            Assert.Equal({"96311 201111 1190 0 0", "96311 201112 0 1190 1", "96312 201111 500 0 0", "96313 201111 0 800 1", "96313 201112 0 800 1", "96314 201111 0 400 1"}, Cartera(Numeros))
+            Assert.Equal({"96311 201111 1190 0 0", "96311 201112 0 1000 1", "96312 201111 500 0 0", "96313 201111 0 800 1", "96313 201112 0 500 1", "96314 201111 0 400 1"}, Cartera(Numeros))
         Finally
             Limpiar()
         End Try
