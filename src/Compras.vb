@@ -357,8 +357,9 @@ Public Class Compras
 
         kardex = New Movimientos
 
-        ' The body runs once before MoveNext is checked, so it executes even when the purchase has
-        ' no detail lines.
+        ' The body runs once before MoveNext is checked, so it is entered only when the purchase
+        ' has detail lines.
+        If tablaDetalle.RowCount > 0 Then
         Do
             Dim existencia As New Movimientos
             Dim historial As New HistorialMovimientos
@@ -397,6 +398,7 @@ Public Class Compras
             End If
 
         Loop While tablaDetalle.MoveNext()
+        End If
 
         ' The header is marked void only after every line has been processed. An exception
         ' part-way through leaves the earlier history and stock changes in place with Anulado
