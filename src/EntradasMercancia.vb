@@ -355,6 +355,7 @@ Partial Public Class EntradasMercancia
         Movimiento = New Movimientos
         ' The condition is tested after the body, so the current row is handled before MoveNext
         ' advances. The loop ends when MoveNext returns False.
+        If detalles.RowCount > 0 Then
         Do
             ' A fresh Movimientos is created for each line and used only for the existence check
             ' that sets the opening balance.
@@ -397,6 +398,7 @@ Partial Public Class EntradasMercancia
             End With
 
         Loop While detalles.MoveNext()
+        End If
 
         'Anulamos el encabezado
         With Encabezado
