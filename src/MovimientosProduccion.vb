@@ -357,6 +357,7 @@ Public Class MovimientosProduccion
         Cmm.Parameters.AddWithValue("@Bodega", Convert.ToString(Bodega))
         Cmm.Parameters.AddWithValue("@Referencia", Convert.ToString(Referencia))
         Cantidad = Cmm.ExecuteScalar
+        connection.Close()
         ' SUM over no matching rows returns NULL, which comes back as DBNull and is reported as 0.
         If IsDBNull(Cantidad) Then
             Total = 0
