@@ -427,7 +427,7 @@ Public Class Cierre
     Public Function actualizarinventario() As Integer
         Dim Ajustes As New TBLAJUSTE
         Dim Trans As New Transacciones
-        Conectar.Conexion = ("Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<password>           ;")
+        Conectar.Conexion = My.Settings.ConexionCierre
         Trans.Iniciar()
 
         ' All adjustment rows are loaded, with no period filter.
@@ -458,7 +458,7 @@ Public Class Cierre
         ' All lookups and documents below use the padded code, e.g. "1" becomes "001".
         Bodega = "00" & Bodega
         Dim Movimientos As New Movimientos
-        Conectar.Conexion = ("Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<password>           ;")
+        Conectar.Conexion = My.Settings.ConexionCierre
         Dim SaldoInventarios As Decimal
         Dim DifCantidad As Decimal
         Dim Producto As New Productos
@@ -480,7 +480,7 @@ Public Class Cierre
                     ' here and turned into a return of 0. The caller's loop therefore goes on with
                     ' the next adjustment.
                     Dim Trans2 As New Transacciones
-                    Conectar.Conexion = ("Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<password>           ;")
+                    Conectar.Conexion = My.Settings.ConexionCierre
                     Trans2.Iniciar()
                     Try
                         'Procedemos a Agregar una salida especial Por la diferencia
@@ -562,7 +562,7 @@ Public Class Cierre
                         DifCantidad = Cantidad - SaldoInventarios
 
                         Dim Trans2 As New Transacciones
-                        Conectar.Conexion = ("Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<password>           ;")
+                        Conectar.Conexion = My.Settings.ConexionCierre
                         Trans2.Iniciar()
                         Try
                             'Procedemos a Agregar una entrada especial Por la diferencia
@@ -638,7 +638,7 @@ Public Class Cierre
                 'El inventario no se encuentra , procedemos a crearlo
                 DifCantidad = Cantidad
                 Dim Trans2 As New Transacciones
-                Conectar.Conexion = ("Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<password>           ;")
+                Conectar.Conexion = My.Settings.ConexionCierre
                 Trans2.Iniciar()
                 Try
                     'Procedemos a Agregar una entrada especial Por la diferencia

@@ -386,7 +386,7 @@ Public Class PreCierre
         Dim Ajuste As New TBLAJUSTE
         Dim trans As New Transacciones
 
-        Conexion = "Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<PASSWORD>           ;"
+        Conexion = My.Settings.ConexionPreCierre
 
         trans.Iniciar()
         Ajuste.LoadAll()
@@ -416,7 +416,7 @@ Public Class PreCierre
         Bodega = "00" + Bodega
         Dim Diferencia As Decimal
         Dim Movim As New Movimientos
-        Conexion = "Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<PASSWORD>           ;"
+        Conexion = My.Settings.ConexionPreCierre
         Dim prod As New Productos
 
         If prod.ValidarExistencia(Referencia) Then
@@ -433,7 +433,7 @@ Public Class PreCierre
                     'salida por ajuste de inventario
 
                     Dim trans4 As New Transacciones
-                    Conexion = "Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<PASSWORD>           ;"
+                    Conexion = My.Settings.ConexionPreCierre
                     trans4.Iniciar()
 
                     Try
@@ -517,7 +517,7 @@ Public Class PreCierre
                     Diferencia = Cantidad - saldo
                     ''''''Entrada especial
                     Dim trans5 As New Transacciones
-                    Conexion = "Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<PASSWORD>           ;"
+                    Conexion = My.Settings.ConexionPreCierre
                     trans5.Iniciar()
 
                     Try
@@ -590,7 +590,7 @@ Public Class PreCierre
                 ''''''Entrada especial
                 Diferencia = Cantidad
                 Dim trans5 As New Transacciones
-                Conexion = "Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<PASSWORD>           ;"
+                Conexion = My.Settings.ConexionPreCierre
                 trans5.Iniciar()
 
                 Try

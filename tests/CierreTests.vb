@@ -1,6 +1,6 @@
 ''' <summary>
-''' Database GM62 on SOFTWARE\SQLEXPRESS, the server and database that the stock count of the month
-''' close names itself, made anew from db.sql.
+''' Database GM62 on SOFTWARE\SQLEXPRESS, the server and database of the default settings that
+''' the stock count of the month close connects with, made anew from db.sql.
 ''' </summary>
 Public Class BaseDatosGM62
     Public Const Cadena As String = "Data Source=SOFTWARE\SQLEXPRESS;Initial Catalog=GM62;User Id=sa;Password=CapaNegocio1"

@@ -27,5 +27,23 @@ Namespace My
                 Return CType(Me("CapaNegocio_com_zensatro_Service1"), String)
             End Get
         End Property
+
+        ''' <summary>The database of the stock count that Cierre adjusts.</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<password>           ;")> _
+        Public ReadOnly Property ConexionCierre() As String
+            Get
+                Return CType(Me("ConexionCierre"), String)
+            End Get
+        End Property
+
+        ''' <summary>The database of the stock count that PreCierre adjusts.</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=SOFTWARE\SQLEXPRESS; Database=GM62; User Id=sa             ; password=<PASSWORD>           ;")> _
+        Public ReadOnly Property ConexionPreCierre() As String
+            Get
+                Return CType(Me("ConexionPreCierre"), String)
+            End Get
+        End Property
     End Class
 End Namespace
