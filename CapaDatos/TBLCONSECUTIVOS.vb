@@ -136,4 +136,12 @@ Public Class TBLCONSECUTIVOS
         End Set
     End Property
 
+    ''' <summary>
+    ''' Locks the document's sequence rows until this thread's transaction ends: a second caller
+    ''' waits here, then reads the number the first one stored.
+    ''' </summary>
+    Public Sub BloquearDocumento(ByVal Documento As Integer)
+        LoadFromRawSql("UPDATE [TBLCONSECUTIVOS] SET [Inicial] = [Inicial] WHERE [Documento] = {0}", Documento)
+    End Sub
+
 End Class

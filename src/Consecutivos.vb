@@ -342,10 +342,13 @@ Public Class Consecutivos
     ''' "MiConnectionString" entry in the configuration file; the other methods leave it unset.
     ''' </summary>
     Public Function GetConsecutivoT(ByVal Documento As Integer) As String
+        Dim Trans As New Transacciones
+        Trans.Iniciar()
         Try
             Dim Objeto As New CapaDatos.TBLCONSECUTIVOS
             With Objeto
                 .ConnectionString = ConfigurationManager.ConnectionStrings("MiConnectionString").ToString
+                .BloquearDocumento(Documento)
                 .Where.Documento.Value = Documento
                 .Where.Documento.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
                 .Query.AddOrderBy(CapaDatos.TBLCONSECUTIVOS.ColumnNames.Descripcion, MyGeneration.dOOdads.WhereParameter.Dir.ASC)
@@ -365,9 +368,11 @@ Public Class Consecutivos
                 ' Save writes the advanced number back. Without it every call would return the
                 ' same number.
                 .Save()
+                Trans.Confirmar()
                 Return consecutivo
             End With
         Catch ex As Exception
+            Trans.Cancelar()
             Throw ex
         End Try
     End Function
@@ -375,9 +380,14 @@ Public Class Consecutivos
     ''' Hands out the current number of the document's sequence and stores the next one.
     ''' </summary>
     Public Function GetConsecutivo(ByVal Documento As Integer) As String
+        Dim Trans As New Transacciones
+        Trans.Iniciar()
         Try
             Dim Objeto As New CapaDatos.TBLCONSECUTIVOS
             With Objeto
+                ' The rows stay locked until Confirmar, so a caller at the same moment waits and
+                ' then reads the number stored here.
+                .BloquearDocumento(Documento)
                 .Where.Documento.Value = Documento
                 .Where.Documento.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
                 ' If several rows share the document, the first one in Descripcion order is the
@@ -396,12 +406,14 @@ Public Class Consecutivos
                     Dim test As String = "{0:" + Semilla.PadRight(.Inicial.Length, ch) + "}"
                     .Inicial = String.Format(test, aux)
                     .Save()
+                    Trans.Confirmar()
                     Return consecutivo
                 Else
                     Throw New Exception("No existe Consecutivo para este documento")
                 End If
             End With
         Catch ex As Exception
+            Trans.Cancelar()
             Throw ex
         End Try
     End Function
@@ -410,9 +422,12 @@ Public Class Consecutivos
     ''' Same as GetConsecutivo, but the sequence is chosen by both document and code.
     ''' </summary>
     Public Function GetConsecutivoCompleto(ByVal Documento As Integer, ByVal Codigo As String) As String
+        Dim Trans As New Transacciones
+        Trans.Iniciar()
         Try
             Dim Objeto As New CapaDatos.TBLCONSECUTIVOS
             With Objeto
+                .BloquearDocumento(Documento)
                 .Where.Documento.Value = Documento
                 .Where.Documento.Operator = MyGeneration.dOOdads.WhereParameter.Operand.Equal
                 .Where.Codigo.Value = Codigo
@@ -426,9 +441,11 @@ Public Class Consecutivos
                 Dim test As String = "{0:" + Semilla.PadRight(.Inicial.Length, ch) + "}"
                 .Inicial = String.Format(test, aux)
                 .Save()
+                Trans.Confirmar()
                 Return consecutivo
             End With
         Catch ex As Exception
+            Trans.Cancelar()
             Throw ex
         End Try
     End Function

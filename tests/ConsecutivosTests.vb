@@ -1,4 +1,4 @@
-' Document numbering. Documents 401 to 403 belong to these tests alone.
+' Document numbering. Documents 401 to 404 belong to these tests alone.
 <Collection("BaseDatos")>
 Public Class ConsecutivosTests
 
@@ -69,6 +69,20 @@ Public Class ConsecutivosTests
             For Each Codigo As String In {"CS3", "CS4", "CS5"}
                 Consecutivo.Eliminar(Codigo)
             Next
+        End Try
+    End Sub
+
+    ''' <summary>Two users taking numbers of one document at the same moment never get the same one.</summary>
+    <Fact>
+    Public Sub DosUsuariosALaVezRecibenNumerosDistintos()
+        Nuevo("CS8", 404, "CS cajas", "C", "100")
+        Try
+            Dim Usuario As Func(Of String()) = Function() Enumerable.Range(1, 10).Select(Function(Vez) New Consecutivos().GetConsecutivo(404)).ToArray()
+            Dim Usuarios() As Threading.Tasks.Task(Of String()) = {Threading.Tasks.Task.Run(Usuario), Threading.Tasks.Task.Run(Usuario)}
+            Assert.Equal(20, Usuarios.SelectMany(Function(Tarea) Tarea.Result).Distinct().Count())
+            Assert.Equal("120", Inicial("CS8"))
+        Finally
+            Call New Consecutivos().Eliminar("CS8")
         End Try
     End Sub
 
