@@ -207,11 +207,11 @@ Public Class TBLPROVEEDORES
         End Set
     End Property
 
-    Public Property LOCALIZACION() As Decimal
+    Public Property LOCALIZACION() As String
         Get
             Return GetColumn("LOCALIZACION")
         End Get
-        Set(ByVal Value As Decimal)
+        Set(ByVal Value As String)
             SetColumn("LOCALIZACION", Value)
         End Set
     End Property

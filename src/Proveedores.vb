@@ -446,7 +446,7 @@ Public Class Proveedores
             If _Calificacion = 1 Then .CALIFICACION = 1
             If _Calificacion = 2 Then .CALIFICACION = 2
             .OTROCONTACTO = _OtroContacto
-            .CONTACTO = _OtroContacto
+            .CONTACTO = _Contacto
             .DIRECCION = _Direccion
             .CODIGOCIUDAD = _CodigoCiudad
             .CIUDAD = _Ciudad
@@ -464,7 +464,7 @@ Public Class Proveedores
             .GRANCONTRIBUYENTE = _GranContribuyente
             .AUTORETENEDOR = _AutoRetenedor
             .SIMPLIFICADO = _Simplificado
-            .LOCALIZACION = _TipoProveedor
+            .LOCALIZACION = _Localizacion
             .CLASIFICACION = _Clasificacion
             .PERSONA = _Persona
             .SECTOR = _Sector
@@ -505,7 +505,7 @@ Public Class Proveedores
             If .CALIFICACION = 1 Then _Calificacion = 1
             If .CALIFICACION = 2 Then _Calificacion = 2
             .OTROCONTACTO = _OtroContacto
-            .CONTACTO = _OtroContacto
+            .CONTACTO = _Contacto
             .DIRECCION = _Direccion
             .CODIGOCIUDAD = _CodigoCiudad
             .CIUDAD = _Ciudad
@@ -523,7 +523,7 @@ Public Class Proveedores
             .GRANCONTRIBUYENTE = _GranContribuyente
             .AUTORETENEDOR = _AutoRetenedor
             .SIMPLIFICADO = _Simplificado
-            .LOCALIZACION = _TipoProveedor
+            .LOCALIZACION = _Localizacion
             .CLASIFICACION = _Clasificacion
             .PERSONA = _Persona
             .SECTOR = _Sector
@@ -655,7 +655,7 @@ Public Class Proveedores
             ' also be added here, in Insertar and in Modificar to make the round trip.
             _RetenedorFuente = .RETENEDORFUENTE
             _OtroContacto = .OTROCONTACTO
-            _OtroContacto = .CONTACTO
+            _Contacto = .CONTACTO
             _Direccion = .DIRECCION
             _CodigoCiudad = .CODIGOCIUDAD
             _Ciudad = .CIUDAD
@@ -672,7 +672,7 @@ Public Class Proveedores
             _GranContribuyente = .GRANCONTRIBUYENTE
             _AutoRetenedor = .AUTORETENEDOR
             _Simplificado = .SIMPLIFICADO
-            _TipoProveedor = CDec(.LOCALIZACION)
+            _Localizacion = .LOCALIZACION
             _Clasificacion = .CLASIFICACION
             _Persona = .PERSONA
             _Sector = .SECTOR

@@ -3,7 +3,8 @@ Public Class ProveedoresTests
 
     Private Shared Function Registrar(ByVal Nit As String, ByVal RazonSocial As String, ByVal Tipo As Decimal, ByVal Calificacion As Decimal) As Proveedores
         Dim Proveedor As New Proveedores With {.Nit = Nit, .RazonSocial = RazonSocial, .TipoProveedor = Tipo, .Calificacion = Calificacion,
-            .OtroContacto = "Compras", .PlazoCredito = 30, .ProntoPago = 1.5D, .FechaNacimiento = #6/1/1995#}
+            .Contacto = "Gerencia", .OtroContacto = "Compras", .Localizacion = "Centro", .PlazoCredito = 30, .ProntoPago = 1.5D,
+            .FechaNacimiento = #6/1/1995#}
         Proveedor.Insertar()
         Return Proveedor
     End Function
@@ -19,6 +20,7 @@ Public Class ProveedoresTests
         Proveedor.CargarProveedor("PV2")
         Proveedor.Direccion = "Carrera 50 # 10-12"
         Proveedor.PlazoCredito = 45
+        Proveedor.Contacto = "Tesoreria"
         Proveedor.Modificar("PV2")
         Dim Cargado As New Proveedores
         Cargado.CargarProveedor("PV2")
@@ -27,6 +29,7 @@ Public Class ProveedoresTests
         Assert.Equal(45, Cargado.PlazoCredito)
         Assert.Equal(1.5D, Cargado.ProntoPago)
         Assert.Equal("Compras", Cargado.OtroContacto)
+        Assert.Equal("Tesoreria", Cargado.Contacto)
 
         Assert.Equal(2, Proveedor.ListarPorNombre("Ltda").Rows.Count)
         Assert.Equal("PV2", Proveedor.ListarPorLetra("Bot").Rows(0)("NIT"))
@@ -48,6 +51,8 @@ Public Class ProveedoresTests
             Proveedor.CargarProveedor("PV3")
             Assert.Equal(2D, Proveedor.TipoProveedor)
             Assert.Equal(2D, Proveedor.Calificacion)
+            Assert.Equal("Gerencia", Proveedor.Contacto)
+            Assert.Equal("Centro", Proveedor.Localizacion)
             Dim Otro As New Proveedores
             Otro.CargarProveedor("PV4")
             Assert.Equal(2D, Otro.TipoProveedor)
