@@ -120,4 +120,13 @@ Public Class TBLRETENCIONES
         End Set
     End Property
 
+    Public Property Retencioniva() As Decimal
+        Get
+            Return GetColumn("Retencioniva")
+        End Get
+        Set(ByVal Value As Decimal)
+            SetColumn("Retencioniva", Value)
+        End Set
+    End Property
+
 End Class

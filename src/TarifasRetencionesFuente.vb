@@ -180,7 +180,7 @@ Public Class TarifasRetencionesFuente
             .Cuentaventas = _CuentaVentas
             .Detalleventas = _DetalleVentas
             .Anticipoiva = _AnticipoIva
-            .Cuenta_autoreteIVA_SIMPLIFI = _RetencionIva
+            .Retencioniva = _RetencionIva
             .Cuenta_autoreteFuente_Autorete = _CuentaAutoRetencionReteFuente
             .Save()
         End With
@@ -200,7 +200,7 @@ Public Class TarifasRetencionesFuente
             .Cuentaventas = _CuentaVentas
             .Detalleventas = _DetalleVentas
             .Anticipoiva = _AnticipoIva
-            .Cuenta_autoreteIVA_SIMPLIFI = _RetencionIva
+            .Retencioniva = _RetencionIva
             .Cuenta_autoreteFuente_Autorete = _CuentaAutoRetencionReteFuente
             .Save()
         End With
@@ -281,7 +281,7 @@ Public Class TarifasRetencionesFuente
             _CuentaVentas = .Cuentaventas
             _DetalleVentas = .Detalleventas
             _AnticipoIva = .Anticipoiva
-            _RetencionIva = .Cuenta_autoreteIVA_SIMPLIFI
+            _RetencionIva = .Retencioniva
 
             _CuentaAutoRetencionReteFuente = .Cuenta_autoreteFuente_Autorete
             _CuentaAutoReteIvaSimplificado = .Cuenta_autoreteIVA_SIMPLIFI

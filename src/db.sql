@@ -2448,6 +2448,7 @@ CREATE TABLE TBLRETENCIONES (
     Detalleventas VARCHAR(255) NULL,
     Porcentaje DECIMAL(18,2) NULL,
     Retencion VARCHAR(50) NOT NULL,
+    Retencioniva DECIMAL(18,2) NULL,
     PRIMARY KEY (Retencion)
 )
 GO

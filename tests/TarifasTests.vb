@@ -53,6 +53,7 @@ Public Class TarifasTests
         Cargada.CargarTarifaRetencionFuente("IMR1")
         Assert.Equal(50D, CDec(Cargada.AnticipoIva))
         Assert.Equal(15D, CDec(Cargada.RetencionIva))
+        Assert.Null(Cargada.CuentaAutoReteIvaSimplificado)
 
         ' Changing the rate keeps the code: the row is still found under IMR1.
         Cargada.Porcentaje = 3.5D
