@@ -147,11 +147,11 @@ Public Class TBLDISTRIBUCIONESPAGO
         End Set
     End Property
 
-    Public Property Saldo_inicial() As Integer
+    Public Property Saldo_inicial() As Decimal
         Get
             Return GetColumn("Saldo_inicial")
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As Decimal)
             SetColumn("Saldo_inicial", Value)
         End Set
     End Property

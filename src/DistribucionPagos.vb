@@ -21,7 +21,7 @@ Public Class DistribucionPagos
     Private _Devuelta As Decimal
     Private _Anulado As Integer
     Private _Consignacion As String
-    Private _SaldoInicial As Integer
+    Private _SaldoInicial As Decimal
     Private _Terminal As String
     Private _Espera As Integer
     Private _Zona As String

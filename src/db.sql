@@ -1397,7 +1397,7 @@ CREATE TABLE TBLDISTRIBUCIONESPAGO (
     Mes VARCHAR(255) NULL,
     Numero INT NULL,
     Origen INT NULL,
-    Saldo_inicial INT NULL,
+    Saldo_inicial DECIMAL(18,2) NULL,
     Terminal VARCHAR(255) NULL,
     Tipo VARCHAR(255) NULL,
     Valor DECIMAL(18,2) NULL,

@@ -6,7 +6,7 @@ Public Class DistribucionPagosTests
         Call New DistribucionPagos With {.Numero = 780001, .Tipo = "RC", .FechaHora = #5/20/2024 10:30:00 AM#, .FormaPago = "EF", .Valor = 500,
             .Devuelta = 20, .Terminal = "T1", .Zona = "Z1", .FechaCreacion = #5/20/2024#}.InsertarEncabezado()
         Call New DistribucionPagos With {.Numero = 780001, .Tipo = "RC", .FechaHora = #5/20/2024 10:30:00 AM#, .FormaPago = "CH", .Cheque = "0012",
-            .Entidad = "B1", .FechaCobro = #5/25/2024#, .Valor = 300, .Terminal = "T1", .FechaCreacion = #5/20/2024#}.InsertarEncabezado()
+            .Entidad = "B1", .FechaCobro = #5/25/2024#, .Valor = 300, .SaldoInicial = 150.5D, .Terminal = "T1", .FechaCreacion = #5/20/2024#}.InsertarEncabezado()
         Dim Distribucion As New DistribucionPagos
         Dim Filas As DataRow() = Distribucion.ListarPorNumero("78000").Select("", "Id")
         Assert.Equal({"EF", "CH"}, Filas.Select(Function(Fila) CStr(Fila("Formapago"))))
@@ -22,6 +22,7 @@ Public Class DistribucionPagosTests
         Cargada.CargarEncabezado(Id)
         Assert.Equal(350D, Cargada.Valor)
         Assert.Equal("B1", Cargada.Entidad)
+        Assert.Equal(150.5D, Cargada.SaldoInicial)
         Assert.Equal(#5/20/2024 10:30:00 AM#, Cargada.FechaHora)
 
         Distribucion.Eliminar(Id)
