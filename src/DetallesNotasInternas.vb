@@ -203,8 +203,7 @@ Public Class DetallesNotasInternas
     ''' <summary>
     ''' For each queued Id, the line is first loaded into this object, because its Numero and
     ''' Naturaleza decide the payable adjustment. Then the line is deleted. When Naturaleza is 1,
-    ''' the payable for that document and month is reduced by Valor. Valor is not reloaded from the
-    ''' line, so the value already set on this object is the one subtracted.
+    ''' the payable for that document and month is reduced by the line's Debitos.
     ''' </summary>
     Public Sub Eliminar(ByVal Mes As String)
         Dim objCPagar As New CuentasxPagar
@@ -215,7 +214,7 @@ Public Class DetallesNotasInternas
             If Naturaleza = 1 Then
                 MsgBox(Numero)
                 objCPagar.ListarPorDocumento(Numero, Mes)
-                objCPagar.Valor = objCPagar.Valor - Valor
+                objCPagar.Valor = objCPagar.Valor - Debitos
                 objCPagar.ModificarPorDocumento(Numero, Mes)
             End If
             With DElimina

@@ -49,7 +49,7 @@ Public Class NotasInternasTests
         Call New CuentasxPagar With {.Numero = "CP1", .Mes = "209501", .Nit = "N1", .Documento = "NI3", .Valor = 1000, .Fecha = Today, .Vencimiento = Today, .FechaCreacion = Today}.InsertarEncabezado()
         Dim Lineas() As Integer = Nota("NI3", 1, 2)
 
-        Dim Detalle As New DetallesNotasInternas With {.Valor = 300}
+        Dim Detalle As New DetallesNotasInternas
         Detalle.AgregarDetalleEliminar(Lineas(0))
         Detalle.AgregarDetalleEliminar(Lineas(1))
         Using Cajas As New Dialogos
