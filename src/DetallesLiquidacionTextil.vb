@@ -246,11 +246,11 @@ Public Class DetallesLiquidacionTextil
         End Set
     End Property
 
-    Public Property Observaciones() As Integer
+    Public Property Observaciones() As String
         Get
             Return _Observaciones
         End Get
-        Set(ByVal value As Integer)
+        Set(ByVal value As String)
             _Observaciones = value
         End Set
     End Property

@@ -38,14 +38,14 @@ Public Class LiquidacionTextilTests
     Public Sub RegistraModificaYEliminaLineasLiquidadas()
         For Each Rollo As String In {"1", "2"}
             Call New DetallesLiquidacionTextil With {.Numero = "LQTD-1", .Referencia = "TELA1", .Rollo = Rollo, .Tela = "TELA1",
-                .Cantidad = 50, .CantidadLiquidar = 48, .DesperdicioProceso = 1.5D, .SobranteRollo = 0.5D, .Observaciones = 7}.InsertarDetalle()
+                .Cantidad = 50, .CantidadLiquidar = 48, .DesperdicioProceso = 1.5D, .SobranteRollo = 0.5D, .Observaciones = "Orillo manchado"}.InsertarDetalle()
         Next
         Dim Detalle As New DetallesLiquidacionTextil
         Dim Lineas As DataTable = Detalle.CargarDetalles("LQTD-1")
         Detalle.CargarDetalleLinea("LQTD-1", "TELA1")
         Assert.Equal("1", Detalle.Rollo)
         Assert.Equal(CInt(Lineas.Rows(0)("Id")), Detalle.Id)
-        Assert.Equal(7, Detalle.Observaciones)
+        Assert.Equal("Orillo manchado", Detalle.Observaciones)
 
         Detalle.TelaFaltante = 2
         Detalle.Modificar(Detalle.Id)
