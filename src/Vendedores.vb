@@ -24,7 +24,7 @@ Public Class Vendedores
     Private _Localizacion As String
     Private _Clasificacion As String
     Private _Persona As String
-    Private _Sector As Integer
+    Private _Sector As String
     Private _FechaNacimiento As Date
     Private _Sexo As String
     Private _Categoria As String

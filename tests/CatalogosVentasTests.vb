@@ -6,7 +6,7 @@ Public Class CatalogosVentasTests
     Public Sub Vendedores()
         Dim Vendedor As New Vendedores With {.Codigo = "VTV1", .Nombre = "Vendedor VT Ana", .Cedula = "52000111", .FechaIngreso = #2/1/2020#,
             .FechaNacimiento = #5/17/1990#, .Comision = 3.5D, .Recaudo0 = 2D, .Recaudo30 = 1.5D, .Recaudo60 = 1D, .Recaudo90 = 0.5D,
-            .Email = "ana@example.com", .Cargo = "Asesora", .Sexo = "F", .Categoria = "A"}
+            .Email = "ana@example.com", .Cargo = "Asesora", .Sexo = "F", .Categoria = "A", .Sector = ""}
         Vendedor.Insertar()
         Call New Vendedores With {.Codigo = "VTV2", .Nombre = "Vendedor VT Luis", .FechaIngreso = #1/1/2021#, .FechaNacimiento = #1/1/1985#}.Insertar()
         Dim Cargado As New Vendedores
