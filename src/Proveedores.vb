@@ -499,11 +499,11 @@ Public Class Proveedores
             .APELLIDO2 = _Apellido2
             .NOMBRE1 = _Nombre1
             .NOMBRE2 = _Nombre2
-            If .TIPOPROVEEDOR = 1 Then _TipoProveedor = 1
-            If .TIPOPROVEEDOR = 2 Then _TipoProveedor = 2
+            If _TipoProveedor = 1 Then .TIPOPROVEEDOR = 1
+            If _TipoProveedor = 2 Then .TIPOPROVEEDOR = 2
             .TIPOPROVEEDOR = _TipoProveedor
-            If .CALIFICACION = 1 Then _Calificacion = 1
-            If .CALIFICACION = 2 Then _Calificacion = 2
+            If _Calificacion = 1 Then .CALIFICACION = 1
+            If _Calificacion = 2 Then .CALIFICACION = 2
             .OTROCONTACTO = _OtroContacto
             .CONTACTO = _Contacto
             .DIRECCION = _Direccion

@@ -21,6 +21,8 @@ Public Class ProveedoresTests
         Proveedor.Direccion = "Carrera 50 # 10-12"
         Proveedor.PlazoCredito = 45
         Proveedor.Contacto = "Tesoreria"
+        Proveedor.TipoProveedor = 2
+        Proveedor.Calificacion = 2
         Proveedor.Modificar("PV2")
         Dim Cargado As New Proveedores
         Cargado.CargarProveedor("PV2")
@@ -30,6 +32,8 @@ Public Class ProveedoresTests
         Assert.Equal(1.5D, Cargado.ProntoPago)
         Assert.Equal("Compras", Cargado.OtroContacto)
         Assert.Equal("Tesoreria", Cargado.Contacto)
+        Assert.Equal(2D, Cargado.TipoProveedor)
+        Assert.Equal(2D, Cargado.Calificacion)
 
         Assert.Equal(2, Proveedor.ListarPorNombre("Ltda").Rows.Count)
         Assert.Equal("PV2", Proveedor.ListarPorLetra("Bot").Rows(0)("NIT"))
