@@ -241,7 +241,7 @@ Public Class Cierre
                                     EncabezadoCuentasXPagar.SaldoInicial = 1
                                     EncabezadoCuentasXPagar.TasaCambio = 0
                                     EncabezadoCuentasXPagar.FechaCreacion = CuentasPagar.FECHACREACION
-                                    EncabezadoCuentasXPagar.CuentaContable = "130505"
+                                    EncabezadoCuentasXPagar.CuentaContable = "220505"
                                     EncabezadoCuentasXPagar.Documento = CuentasPagar.Documento
                                     EncabezadoCuentasXPagar.InsertarEncabezado()
                                 Else
@@ -272,7 +272,7 @@ Public Class Cierre
                                     EncabezadoCuentasXPagar.SaldoInicial = 1
                                     EncabezadoCuentasXPagar.TasaCambio = 0
                                     EncabezadoCuentasXPagar.FechaCreacion = CuentasPagar.FECHACREACION
-                                    EncabezadoCuentasXPagar.CuentaContable = "130505"
+                                    EncabezadoCuentasXPagar.CuentaContable = "220505"
                                     EncabezadoCuentasXPagar.Documento = CuentasPagar.Documento
                                     EncabezadoCuentasXPagar.InsertarEncabezado()
                                 Else

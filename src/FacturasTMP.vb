@@ -542,7 +542,7 @@ Public Class FacturasTMP
     ''' <summary>
     ''' Adds a new header row with every field of this object, including NUMERO, which the caller
     ''' must set as the key. If anything fails, such as Save rejecting a duplicate NUMERO, the
-    ''' transaction is cancelled and the method returns normally without raising.
+    ''' transaction is cancelled and the error is raised to the caller.
     ''' </summary>
     Public Sub InsertarEncabezado()
         Dim Trans As New Transacciones
@@ -615,12 +615,13 @@ Public Class FacturasTMP
             Trans.Confirmar()
         Catch ex As Exception
             Trans.Cancelar()
+            Throw
         End Try
     End Sub
 
     ''' <summary>
     ''' Overwrites every non-key column of the row whose key is Numero with this object's fields. A
-    ''' failure cancels the transaction and returns without raising.
+    ''' failure, such as a Numero with no row, cancels the transaction and is raised to the caller.
     ''' </summary>
     Public Sub ModificarEncabezadoConexion(ByVal Numero As String)
         Dim Trans As New Transacciones
@@ -688,6 +689,7 @@ Public Class FacturasTMP
             Trans.Confirmar()
         Catch ex As Exception
             Trans.Cancelar()
+            Throw
         End Try
     End Sub
 
@@ -759,12 +761,13 @@ Public Class FacturasTMP
             Trans.Confirmar()
         Catch ex As Exception
             Trans.Cancelar()
+            Throw
         End Try
     End Sub
 
     ''' <summary>
     ''' Deletes the header row with key Referencia. DeleteAll marks the loaded rows and Save applies
-    ''' the delete. A failure cancels the transaction and returns without raising.
+    ''' the delete. A failure cancels the transaction and is raised to the caller.
     ''' </summary>
     Public Sub Eliminar(ByVal Referencia As String)
         Dim Trans As New Transacciones
@@ -781,6 +784,7 @@ Public Class FacturasTMP
             Trans.Confirmar()
         Catch ex As Exception
             Trans.Cancelar()
+            Throw
         End Try
     End Sub
 

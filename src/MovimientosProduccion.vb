@@ -356,8 +356,12 @@ Public Class MovimientosProduccion
         Cmm.Parameters.AddWithValue("@Mes", Convert.ToString(Mes))
         Cmm.Parameters.AddWithValue("@Bodega", Convert.ToString(Bodega))
         Cmm.Parameters.AddWithValue("@Referencia", Convert.ToString(Referencia))
-        Cantidad = Cmm.ExecuteScalar
-        connection.Close()
+        Try
+            Cantidad = Cmm.ExecuteScalar
+        Finally
+            Cmm.Dispose()
+            connection.Close()
+        End Try
         ' SUM over no matching rows returns NULL, which comes back as DBNull and is reported as 0.
         If IsDBNull(Cantidad) Then
             Total = 0

@@ -218,7 +218,7 @@ Public Class PreCierre
                                     cXpagar.SaldoInicial = 1
                                     cXpagar.TasaCambio = 0
                                     cXpagar.FechaCreacion = cXPDAO.FECHACREACION
-                                    cXpagar.CuentaContable = "130505"
+                                    cXpagar.CuentaContable = "220505"
                                     cXpagar.Documento = cXPDAO.Documento
                                     cXpagar.InsertarEncabezado()
                                 End If
@@ -249,7 +249,7 @@ Public Class PreCierre
                                     cXpagar.SaldoInicial = 1
                                     cXpagar.TasaCambio = 0
                                     cXpagar.FechaCreacion = cXPDAO.FECHACREACION
-                                    cXpagar.CuentaContable = "130505"
+                                    cXpagar.CuentaContable = "220505"
                                     cXpagar.Documento = cXPDAO.Documento
                                     cXpagar.InsertarEncabezado()
                                 End If

@@ -91,6 +91,7 @@ Public Class CierreTests
         Dim Pagar As New CuentasxPagar
         Pagar.CargarEncabezado("FP1", "209001", "N2")
         Assert.Equal(350D, Pagar.SaldoInicioMes)
+        Assert.Equal("220505", Pagar.CuentaContable)
     End Sub
 
     <Fact>

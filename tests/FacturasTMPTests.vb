@@ -13,13 +13,14 @@ Public Class FacturasTMPTests
         Try
             Dim Factura As FacturasTMP = Nueva("96200001", "N71")
             Nueva("96200002", "N71")
-            Nueva("96200001", "N79")
+            Assert.ThrowsAny(Of Exception)(Sub() Nueva("96200001", "N79"))
             Assert.True(Factura.ValidarExistencia("96200002"))
 
             Factura.Mesa = "M9"
             Factura.ModificarEncabezado("96200001")
             Factura.Valor = 3000
             Factura.ModificarEncabezadoConexion("96200002")
+            Assert.ThrowsAny(Of Exception)(Sub() Factura.ModificarEncabezado("96299999"))
             Dim Cargada As New FacturasTMP
             Cargada.CargarEncabezado("96200001")
             Assert.Equal({"N71", "M9"}, {Cargada.Nit, Cargada.Mesa})

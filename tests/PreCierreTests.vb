@@ -15,6 +15,8 @@ Public Class PreCierreTests
     Public Sub ElPrecierreLlevaLosSaldosSinAvanzarElMes()
         BaseDatosGM62.Control("2088", "06")
         Kardex("C3", "208806", "CP1", 10, Entradas:=3, Ventas:=4)
+        Call New CuentasxPagar With {.Numero = "PP1", .Mes = "208806", .Nit = "N3", .Fecha = Today, .Vencimiento = Today, .FechaCreacion = Today,
+                                     .Valor = 500, .Debitos = 100}.InsertarEncabezado()
         Dim Finalizado As Boolean, Hilo As Threading.Thread = Nothing
         Dim Precierre As New PreCierre
         AddHandler Precierre.ProcesoIniciado, Sub(Total1, Total2, Total3, Total4) Hilo = Threading.Thread.CurrentThread
@@ -24,6 +26,10 @@ Public Class PreCierreTests
 
         Assert.True(Finalizado)
         Assert.Equal(9D, Existencias("C3", "208807", "CP1").SaldoInicial)
+        Dim Pagar As New CuentasxPagar
+        Pagar.CargarEncabezado("PP1", "208807", "N3")
+        Assert.Equal({400D, 1D}, {Pagar.SaldoInicioMes, Pagar.SaldoInicial})
+        Assert.Equal("220505", Pagar.CuentaContable)
         Assert.Equal("208806", BaseDatosGM62.MesDeControl())
     End Sub
 
